@@ -594,7 +594,7 @@ Friend Class POSCompleteMySQL
 
         selectSQLStatement = "Select DocumentTypeHeader, pc.CMTransactionID, pc.CMComputerID, ot.ShopID, ot.TransactionName, ot.QueueName, pc.InsertDate as PaidTime, " & _
             " pc.ReceiptYear, pc.ReceiptMonth, pc.ReceiptID, pc.PaidStaffID, s.StaffCode, s.StaffFirstName, s.StaffLastName, " & _
-            " pc.CreditMoneyStatusID as TransactionStatusID, ot.SaleMode, pc.PayDate as SaleDate, ot.NoCustomer, ot.NoCustomerWhenOpen, " & _
+            " pc.CreditMoneyStatusID as TransactionStatusID, ot.SaleMode, pc.PayDate as SaleDate, ot.NoCustomer, ot.NoCustomerWhenOpen, ot.NoPrintBillDetail, " & _
             " ot.BillDetailReferenceNo, ot.ReferenceNo, ot.ReceiptProductRetailPrice, ot.OtherIncome, ot.OtherIncomeVAT, " & _
             " ot.ServiceCharge, ot.ServiceChargeVAT, ot.ReceiptSalePrice, ot.ReceiptPayPrice, ot.ReceiptDiscount, ot.ReceiptTotalAmount " & _
             "From PayByCreditMoney pc INNER JOIN OrderTransaction ot ON  " & _
@@ -651,7 +651,7 @@ Friend Class POSCompleteMySQL
 
         selectSQLStatement = "Select DocumentTypeHeader, pc.CMTransactionID, pc.CMComputerID, ot.ShopID, ot.TransactionName, ot.QueueName, pc.InsertDate as PaidTime, " & _
             " pc.ReceiptYear, pc.ReceiptMonth, pc.ReceiptID, pc.PaidStaffID, s.StaffCode, s.StaffFirstName, s.StaffLastName, " & _
-            " pc.CreditStatusID as TransactionStatusID, ot.SaleMode, pc.PayDate as SaleDate, ot.NoCustomer, ot.NoCustomerWhenOpen, " & _
+            " pc.CreditMoneyStatusID as TransactionStatusID, ot.SaleMode, pc.PayDate as SaleDate, ot.NoCustomer, ot.NoCustomerWhenOpen, ot.NoPrintBillDetail, " & _
             " ot.BillDetailReferenceNo, ot.ReferenceNo, ot.ReceiptProductRetailPrice, ot.OtherIncome, ot.OtherIncomeVAT, " & _
             " ot.ServiceCharge, ot.ServiceChargeVAT, ot.ReceiptSalePrice, ot.ReceiptPayPrice, ot.ReceiptDiscount, ot.ReceiptTotalAmount " & _
             "From PayByCreditMoney pc INNER JOIN OrderTransaction ot ON  " & _

@@ -290,7 +290,7 @@ Partial Class frmDisplayCompleteTransactionDetail
         End Select
 
         ' This runs on the finished result table, before the list is filled from it.
-        RetrievePaidTransactionDetailList(clsVariable, dtSearchTransaction, False)
+        RetrievePaidTransactionDetailList(clsVariable, dtSearchTransaction, selectSearchReceiptType = PaymentBy.CreditMoney)
 
         lvwBillNumber.Items.Clear()
 
