@@ -39,7 +39,7 @@ Public MustInherit Class TestCase
         Exec("INSERT INTO DocumentType(DocumentTypeID, LangID, ShopID, ComputerID, DocumentTypeHeader) VALUES (8, 1, 0, 0, 'AB'), (33, 1, 0, 0, 'CM'), (20, 1, 1, 0, 'OR');" & _
              "INSERT INTO SaleMode VALUES (1, 0, NULL), (2, 0, '(T)'), (4, 0, NULL);" & _
              "INSERT INTO PayType(TypeID, DisplayName, IsOtherReceipt, IsPrintOtherReceipt) VALUES (1, 'Cash', 0, 0), (2, 'Credit card', 0, 0), (5, 'Credit', 0, 0), (20, 'Coupon', 1, 1);" & _
-             "INSERT INTO PaymentTypeMaterialDocument VALUES (20, 20);" & _
+             "INSERT INTO PaymentTypeMaterialDocument VALUES (20, 20); INSERT INTO CreditCardType VALUES (1, 'VISA');" & _
              "INSERT INTO Products(ProductID, ProductCode, ProductName) VALUES (101, 'P101', 'Coffee'), (102, 'P102', 'Cake');" & _
              "INSERT INTO Staffs VALUES (7, 'S07', 'Somchai', 'Jaidee', SHA2('1234', 256)), (8, 'S08', 'Malee', 'Dee', SHA2('5678', 256));" & _
              "INSERT INTO StaffPermission VALUES (7, 'Void_Order_Transaction');" & _
@@ -58,6 +58,7 @@ Public MustInherit Class TestCase
         clsUtilData.POSCancelReceiptWhenNewFullTax = False
         clsUtilData.POSDisplayPriceAtProductSetParent = False
         clsUtilData.POSTotalTransactionRoundType = 0
+        clsUtilData.POSNoDigitForRoundingDecimal = 2
         clsUtilData.dtOrderTransactionField = Query("Select * From OrderTransaction Limit 0")
         clsUtilData.dtPOSPayType = Query("Select TypeID as PayTypeID, IsOtherReceipt, IsPrintOtherReceipt From PayType")
         File.Delete(PrintLog.FilePath)

@@ -8,6 +8,19 @@ Public Class VoidTests
         Return CInt(Scalar("Select TransactionStatusID From OrderTransaction Where TransactionID = " & transID))
     End Function
 
+    Private Shared Function Listed(ByVal form As Form) As ListView
+        Return Ctl(Of ListView)(form, "lvwBillNumber")
+    End Function
+
+    Private Shared Function SelectBill(ByVal index As Integer) As Func(Of Form, Boolean)
+        Return OnScreen(Sub(form)
+                            For Each item As ListViewItem In Listed(form).Items
+                                item.Selected = (item.Index = index)
+                            Next
+                            Click(form, "cmdSelectBill")
+                        End Sub)
+    End Function
+
     Public Sub VoidsCashBillFoundByDate()
         AddBill(1, 125)
         AddLine(1, 1, 101, 2, 50)
@@ -18,17 +31,18 @@ Public Class VoidTests
         clsUtilData.POSComputerProperty("PrintVoidOrderOption") = 1
         clsUtilData.POSDefaultComputerProperty("PrintToKitchen") = 1
         clsUtilData.POSShopProperty("HasCheckerSystem") = 2
+        clsUtilData.POSShopProperty("RequiredNoteForVoidTransaction") = 1
         Answer(Press("cmdSearchBill"),
                OnScreen(Sub(form)
-                            AssertEqual("AB032017/125", Ctl(Of ListView)(form, "lvwBillNumber").Items(0).SubItems(1).Text, "Bill found")
+                            AssertEqual("AB032017/125", Listed(form).Items(0).SubItems(1).Text, "Bill found")
                             AssertEqual("Coffee", Ctl(Of ListView)(form, "lvwShowBillDetail").Items(0).SubItems(1).Text, "First line")
                             AssertEqual("150.00", Ctl(Of Label)(form, "lblBillPrice").Text, "Bill total")
                             Click(form, "xcmdSubmitVoidBill")
                         End Sub),
                Reply(VOID_BILL, DialogResult.Yes),
-               Authorize("S07", reasonIndex:=0),
+               Authorize("S07", note:="Customer's mistake", reasonIndex:=0),
                OnScreen(Sub(form)
-                            AssertEqual(0, Ctl(Of ListView)(form, "lvwBillNumber").Items.Count, "Bills listed after the void")
+                            AssertEqual(0, Listed(form).Items.Count, "Bills listed after the void")
                             Click(form, "cmdClose")
                         End Sub))
         POSModule.VoidTransaction(New Data_POSAuthorize)
@@ -36,12 +50,183 @@ Public Class VoidTests
 
         AssertEqual(5, Status(1), "Bill status")
         AssertEqual("3,3", Scalar("Select GROUP_CONCAT(OrderStatusID ORDER BY OrderDetailID) From OrderDetail Where TransactionID = 1"), "Line statuses")
-        AssertEqual("7 Wrong order", Scalar("Select CONCAT(VoidStaffID, ' ', VoidReason) From OrderTransaction Where TransactionID = 1"), "Void staff and reason")
+        AssertEqual("7 Wrong order, Customer's mistake", Scalar("Select CONCAT(VoidStaffID, ' ', VoidReason) From OrderTransaction Where TransactionID = 1"), "Void staff and reason")
         AssertEqual("1 22", Scalar("Select CONCAT(ReasonID, ' ', ReasonType) From OrderReasonDetail Where TransactionID = 1"), "Reason row")
         AssertEqual("99,1", Scalar("Select GROUP_CONCAT(ProcessStatus ORDER BY OrderDetailID) From OrderProcessDetailFront"), "Kitchen process statuses")
         Dim lines() As String = PrintLines()
         AssertTrue(lines.Contains("PrintVoidTransactionReceipt(1, 1, AB032017/125, 1, 1)"), "Void receipt printed: " & String.Join(" | ", lines))
         AssertTrue(lines.Any(Function(l) l.StartsWith("RePrintJobOrderFromFront(1, 1, 1, 0, , 0, , True, 7, S07, Somchai, Jaidee")), "Kitchen void slip: " & String.Join(" | ", lines))
+    End Sub
+
+    ''' <summary>
+    ''' An other-payment receipt, voided on the not-produced path that real-time stock opens.
+    ''' </summary>
+    Public Sub VoidsOtherPaymentBillAsNotProduced()
+        AddBill(7, 7, statusID:=11, docType:=20)
+        AddLine(7, 1, 101, 1, 80)
+        AddPay(7, 1, 20, 80)
+        clsUtilData.POSShopProperty("IsStockAtRealTime") = 1
+        clsUtilData.POSShopProperty("VoidBillProduceProductOption") = 1
+        Answer(OnScreen(Sub(form)
+                            Ctl(Of ComboBox)(form, "cboReceiptType").SelectedIndex = 2
+                            Click(form, "cmdSearchBill")
+                        End Sub),
+               OnScreen(Sub(form)
+                            AssertEqual("OR032017/7", Listed(form).Items(0).SubItems(1).Text, "Other-payment bill found")
+                            AssertTrue(Ctl(Of CheckBox)(form, "chkPrintVoidReceipt").Checked, "Void receipt asked for")
+                            Click(form, "xcmdSubmitVoidBill")
+                        End Sub),
+               Reply(VOID_BILL, DialogResult.Yes),
+               Authorize("S07"),
+               Press("cmdClose"))
+        POSModule.VoidTransaction(New Data_POSAuthorize)
+        CheckAnswered()
+
+        AssertEqual(13, Status(7), "Bill status")
+        AssertEqual(4, Scalar("Select OrderStatusID From OrderDetail Where TransactionID = 7"), "Line status")
+        AssertTrue(PrintLines().Contains("PrintVoidTransactionReceipt(7, 1, OR032017/7, 1, 1)"), "Void receipt printed")
+    End Sub
+
+    Public Sub VoidsCreditMoneyBill()
+        AddBill(3, 127)
+        AddLine(3, 1, 102, 2, 50)
+        AddPay(3, 1, 5, 100)
+        Exec("INSERT INTO Members VALUES (1, 'M001', 'Anong', 'Sukjai');" & _
+             "INSERT INTO PayByCreditMoney(CMTransactionID, CMComputerID, TransactionID, ComputerID, PayID, PayAmount, PreviousCreditMoney, ReceiptYear, ReceiptMonth, ReceiptID, " & _
+             "PaidStaffID, InsertDate, PayDate, MemberID) VALUES (100, 1, 3, 1, 1, 60, 100, 2017, 3, 1, 7, @p0, @p0, 1), (101, 1, 3, 1, 2, 40, 40, 2017, 3, 2, 7, @p1, @p1, 1)", _
+             SaleDate, SaleDate.AddDays(1))
+        Answer(OnScreen(Sub(form)
+                            Ctl(Of ComboBox)(form, "cboReceiptType").SelectedIndex = 1
+                            Click(form, "cmdSearchBill")
+                        End Sub),
+               OnScreen(Sub(form)
+                            AssertEqual("CM032017/1", Listed(form).Items(0).SubItems(1).Text, "Credit-money receipt found")
+                            AssertEqual("100.00", Ctl(Of ListView)(form, "lvwCMDetail").Items(2).SubItems(2).Text, "Previous credit money")
+                            Click(form, "xcmdSubmitVoidBill")
+                        End Sub),
+               Reply(VOID_BILL, DialogResult.Yes),
+               Authorize("S07", reasonIndex:=1),
+               Press("cmdClose"))
+        POSModule.VoidTransaction(New Data_POSAuthorize)
+        CheckAnswered()
+
+        AssertEqual("3 7 Customer left", Scalar("Select CONCAT(CreditMoneyStatusID, ' ', VoidStaffID, ' ', VoidReason) From PayByCreditMoney Where CMTransactionID = 100"), "Voided credit money")
+        AssertEqual(100, Scalar("Select PreviousCreditMoney From PayByCreditMoney Where CMTransactionID = 101"), "Later payment's previous credit money")
+        AssertEqual(0, Scalar("Select Paid From PayDetail Where TransactionID = 3"), "Credit pay of the bill")
+        AssertEqual("2 22", Scalar("Select CONCAT(ReasonID, ' ', ReasonType) From OrderReasonDetail Where TransactionID = 100"), "Reason row")
+        AssertEqual(2, Status(3), "The bill itself")
+    End Sub
+
+    ''' <summary>
+    ''' A staff without the permission, a wrong password, a missing required note and a cancel
+    ''' each end with the refusal and leave the bill as it was.
+    ''' </summary>
+    Public Sub RefusedAuthorizationChangesNothing()
+        AddBill(1, 125)
+        AddLine(1, 1, 101, 1, 150)
+        clsUtilData.POSShopProperty("RequiredNoteForVoidTransaction") = 1
+        Dim noteMissing As Func(Of Form, Boolean) =
+            Function(form As Form)
+                If form.GetType().Name <> "frmAuthorizeStaff" Then
+                    Return False
+                End If
+                Ctl(Of TextBox)(form, "txtStaffCode").Text = "S07"
+                Ctl(Of TextBox)(form, "txtPassword").Text = "1234"
+                AssertTrue(Not Ctl(Of Button)(form, "cmdOK").Enabled, "OK allowed without the required note")
+                Click(form, "cmdCancel")
+                Return True
+            End Function
+        Answer(Press("cmdSearchBill"),
+               Press("xcmdSubmitVoidBill"), Reply(VOID_BILL, DialogResult.Yes), Authorize("S08", "5678", "note"), Reply(NOT_ALLOWED, DialogResult.OK),
+               Press("xcmdSubmitVoidBill"), Reply(VOID_BILL, DialogResult.Yes), Authorize("S07", "wrong", "note"), Reply(NOT_ALLOWED, DialogResult.OK),
+               Press("xcmdSubmitVoidBill"), Reply(VOID_BILL, DialogResult.Yes), noteMissing, Reply(NOT_ALLOWED, DialogResult.OK),
+               Press("xcmdSubmitVoidBill"), Reply(VOID_BILL, DialogResult.No),
+               Press("cmdClose"))
+        POSModule.VoidTransaction(New Data_POSAuthorize)
+        CheckAnswered()
+
+        AssertEqual(2, Status(1), "Bill status")
+        AssertEqual(1, Scalar("Select OrderStatusID From OrderDetail Where TransactionID = 1"), "Line status")
+        AssertEqual(0, Scalar("Select Count(*) From OrderReasonDetail"), "Reason rows")
+        AssertEqual(0, PrintLines().Length, "Prints")
+    End Sub
+
+    Public Sub AlreadyVoidedBillIsLeftAsItIs()
+        AddBill(1, 125)
+        AddLine(1, 1, 101, 1, 150)
+        Answer(Press("cmdSearchBill"),
+               OnScreen(Sub(form)
+                            ' Another terminal voids the bill while it is on this screen.
+                            Exec("Update OrderTransaction Set TransactionStatusID = 5 Where TransactionID = 1")
+                            Click(form, "xcmdSubmitVoidBill")
+                        End Sub),
+               Reply(NOT_ALLOWED, DialogResult.OK),
+               OnScreen(Sub(form)
+                            AssertEqual(0, Listed(form).Items.Count, "Bills listed after the refusal")
+                            Click(form, "cmdClose")
+                        End Sub))
+        POSModule.VoidTransaction(New Data_POSAuthorize)
+        CheckAnswered()
+
+        AssertEqual(0, Scalar("Select VoidStaffID From OrderTransaction Where TransactionID = 1"), "Void staff")
+        AssertEqual(1, Scalar("Select OrderStatusID From OrderDetail Where TransactionID = 1"), "Line status")
+        AssertEqual(0, PrintLines().Length, "Prints")
+    End Sub
+
+    ''' <summary>
+    ''' A bill marked with a full tax invoice cannot be picked; one linked to an active full tax
+    ''' invoice can be picked but not voided.
+    ''' </summary>
+    Public Sub FullTaxInvoiceBlocksTheBill()
+        AddBill(1, 125)
+        AddLine(1, 1, 101, 1, 150)
+        AddBill(2, 126)
+        AddLine(2, 1, 101, 1, 150)
+        Exec("Update OrderTransaction Set HasFullTaxInvoice = 1 Where TransactionID = 1;" & _
+             "INSERT INTO OrderFullTaxInvoiceLink VALUES (2, 1, 1, 9, 1); INSERT INTO OrderTransactionFullTaxInvoice VALUES (9, 1, 8)")
+        clsUtilData.POSCancelReceiptWhenNewFullTax = True
+        Answer(Press("cmdSearchBill"),
+               SelectBill(0), Reply("ใบเสร็จมีการออกใบกำกับภาษีแล้ว", DialogResult.OK),
+               OnScreen(Sub(form)
+                            AssertTrue(Not Ctl(Of Button)(form, "xcmdSubmitVoidBill").Enabled, "Void allowed on a bill with a full tax invoice")
+                            AssertEqual(Color.Red, Listed(form).Items(0).ForeColor, "Colour of the blocked bill")
+                        End Sub),
+               SelectBill(1), Press("xcmdSubmitVoidBill"), Reply(NOT_ALLOWED, DialogResult.OK),
+               Press("cmdClose"))
+        POSModule.VoidTransaction(New Data_POSAuthorize)
+        CheckAnswered()
+
+        AssertEqual(2, Status(1), "Bill marked with a full tax invoice")
+        AssertEqual(2, Status(2), "Bill linked to a full tax invoice")
+    End Sub
+
+    ''' <summary>
+    ''' With reference barcodes on, the search takes the typed reference: empty is refused, a
+    ''' printed receipt number is parsed into its parts, and text that is not one finds nothing.
+    ''' </summary>
+    Public Sub SearchesByReference()
+        AddBill(1, 125)
+        AddLine(1, 1, 101, 1, 150)
+        AddBill(2, 126)
+        clsUtilData.POSShopProperty("PrintReferenceBarCodeInReceipt") = ReferenceBarCodeSetting.enumHardwrite
+        Dim searchFor = Function(reference As String) OnScreen(Sub(form)
+                                                                   Ctl(Of RadioButton)(form, "optSearchBillByBillNumber").Checked = True
+                                                                   Ctl(Of TextBox)(form, "txtBillReferenceNo").Text = reference
+                                                                   Click(form, "cmdSearchBill")
+                                                               End Sub)
+        Dim found = Function(count As Integer) OnScreen(Sub(form) AssertEqual(count, Listed(form).Items.Count, "Bills found"))
+        Answer(searchFor(""), Reply(FAILED, DialogResult.OK),
+               searchFor("AB032017/125"),
+               OnScreen(Sub(form)
+                            AssertEqual("AB032017/125", Listed(form).Items(0).SubItems(1).Text, "Bill found")
+                            AssertEqual("AB032017/125", Ctl(Of Label)(form, "txtReceiptNumber").Text, "Bill selected")
+                        End Sub),
+               searchFor("XY032017/125"), found(0),
+               searchFor("AB0317/125"), found(0),
+               searchFor("AB032017-126"), found(1),
+               Press("cmdClose"))
+        POSModule.VoidTransaction(New Data_POSAuthorize)
+        CheckAnswered()
     End Sub
 
 End Class
