@@ -408,6 +408,7 @@ Partial Class frmDisplayCompleteTransactionDetail
         tmpListViewItem.SubItems.Add(CStr(transComID))
         tmpListViewItem.SubItems.Add(CStr(shopID))
 
+        tmpListViewItem.ForeColor = foreColor
         Select Case _displayFor
             Case DisplayCompleteTransactionFor.ForReprint
                 Select Case transStatus
@@ -416,7 +417,6 @@ Partial Class frmDisplayCompleteTransactionDetail
                 End Select
         End Select
 
-        tmpListViewItem.ForeColor = foreColor
         lvwBillNumber.Items.Add(tmpListViewItem)
     End Sub
 

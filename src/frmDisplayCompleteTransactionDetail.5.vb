@@ -127,7 +127,7 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
                 End If
             Case PaymentBy.CreditMoney
                 If ReprintAndVoidModule.VoidCreditMoneyBill(clsVariable, selTransID, selComID, selTransShopID, selReceiptNo, _
-                                                         selectSearchReceiptType, chkPrintVoidReceipt.Checked) = True Then
+                                                         selectSearchReceiptType, chkPrintVoidReceipt.Checked) = False Then
                     Exit Sub
                 End If
         End Select

@@ -29,7 +29,7 @@ Public Class ReprintTests
     End Sub
 
     ''' <summary>
-    ''' Voided bills are listed only when asked for, and reprint as void receipts.
+    ''' Voided bills are listed, in red, only when asked for, and reprint as void receipts.
     ''' </summary>
     Public Sub ReprintsVoidedBillAsVoidReceipt()
         AddBill(2, 126, statusID:=5)
@@ -40,7 +40,10 @@ Public Class ReprintTests
                             Ctl(Of CheckBox)(form, "chkIncludeVoidTransaction").Checked = True
                             Click(form, "cmdSearchBill")
                         End Sub),
-               Press("xcmdReprintBill"),
+               OnScreen(Sub(form)
+                            AssertEqual(Color.Red, Ctl(Of ListView)(form, "lvwBillNumber").Items(0).ForeColor, "Colour of the voided bill")
+                            Click(form, "xcmdReprintBill")
+                        End Sub),
                Press("cmdClose"))
         POSModule.ReprintTransaction(New Data_POSAuthorize With {.AuthorizeStaffID = 7})
         CheckAnswered()

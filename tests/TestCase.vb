@@ -125,7 +125,7 @@ Public MustInherit Class TestCase
 #Region "Checks"
     Protected Shared Sub AssertEqual(ByVal expected As Object, ByVal actual As Object, ByVal what As String)
         If Not Equals(expected, actual) AndAlso Not (IsNumeric(expected) AndAlso IsNumeric(actual) AndAlso CDec(expected) = CDec(actual)) Then
-            Throw New Exception(what & ": expected <" & CStr(expected) & "> but was <" & CStr(actual) & ">")
+            Throw New Exception(what & ": expected <" & Convert.ToString(expected) & "> but was <" & Convert.ToString(actual) & ">")
         End If
     End Sub
 

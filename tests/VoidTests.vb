@@ -106,7 +106,10 @@ Public Class VoidTests
                         End Sub),
                Reply(VOID_BILL, DialogResult.Yes),
                Authorize("S07", reasonIndex:=1),
-               Press("cmdClose"))
+               OnScreen(Sub(form)
+                            AssertEqual(0, Listed(form).Items.Count, "Receipts listed after the void")
+                            Click(form, "cmdClose")
+                        End Sub))
         POSModule.VoidTransaction(New Data_POSAuthorize)
         CheckAnswered()
 
