@@ -87,6 +87,25 @@ Public Class VoidTests
         AssertTrue(PrintLines().Contains("PrintVoidTransactionReceipt(7, 1, OR032017/7, 1, 1)"), "Void receipt printed")
     End Sub
 
+    ''' <summary>
+    ''' The production program searches the sale document type of the shop's payments only.
+    ''' </summary>
+    Public Sub SearchesProductionProgramReceipts()
+        AddBill(1, 125)
+        AddBill(7, 7, statusID:=11, docType:=20)
+        clsUtilData.POSFrontProgramFor = 1
+        Answer(OnScreen(Sub(form)
+                            AssertEqual("Production Program", String.Join(",", Ctl(Of ComboBox)(form, "cboReceiptType").Items.Cast(Of String)), "Receipt types")
+                            Click(form, "cmdSearchBill")
+                        End Sub),
+               OnScreen(Sub(form)
+                            AssertEqual("OR032017/7", String.Join(",", Listed(form).Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text)), "Bills found")
+                            Click(form, "cmdClose")
+                        End Sub))
+        POSModule.VoidTransaction(New Data_POSAuthorize)
+        CheckAnswered()
+    End Sub
+
     Public Sub VoidsCreditMoneyBill()
         AddBill(3, 127)
         AddLine(3, 1, 102, 2, 50)
@@ -201,6 +220,33 @@ Public Class VoidTests
 
         AssertEqual(2, Status(1), "Bill marked with a full tax invoice")
         AssertEqual(2, Status(2), "Bill linked to a full tax invoice")
+    End Sub
+
+    ''' <summary>
+    ''' The month and year come from the receipts on file, the number from the keypad, whose OK
+    ''' searches.
+    ''' </summary>
+    Public Sub SearchesByBillNumberWithKeypad()
+        AddBill(1, 125)
+        AddLine(1, 1, 101, 1, 150)
+        AddBill(2, 126)
+        AddLine(2, 1, 101, 1, 150)
+        Answer(OnScreen(Sub(form)
+                            Dim monthYear As ComboBox = Ctl(Of ComboBox)(form, "cboBillFrontPart")
+                            AssertEqual("ไม่ระบุ,032017", String.Join(",", monthYear.Items.Cast(Of String)), "Months with receipts")
+                            monthYear.SelectedIndex = 1
+                            Ctl(Of RadioButton)(form, "optSearchBillByBillNumber").Checked = True
+                            For Each key As String In {"cmdKeyBoard", "xcmdOne", "xcmdTwo", "xcmdSix", "xcmdKeypadBack", "xcmdFive", "xcmdKeypadOk"}
+                                Ctl(Of Button)(form, key).PerformClick()
+                            Next
+                        End Sub),
+               OnScreen(Sub(form)
+                            AssertEqual("125", Ctl(Of TextBox)(form, "txtBillRearPart").Text, "Number typed")
+                            AssertEqual("AB032017/125", String.Join(",", Listed(form).Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text)), "Bills found")
+                            Click(form, "cmdClose")
+                        End Sub))
+        POSModule.VoidTransaction(New Data_POSAuthorize)
+        CheckAnswered()
     End Sub
 
     ''' <summary>
