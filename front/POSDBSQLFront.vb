@@ -35,15 +35,25 @@ Namespace POSDBSQLFront
     ''' </summary>
     Public Class POSManageTransaction
 
-        Private Shared Function TransactionTable(ByVal isFrontTable As Boolean) As String
-            If isFrontTable Then
-                Return "OrderTransactionFront"
+        ''' <summary>
+        ''' The table, or its twin of open transactions (the same name ending in Front).
+        ''' </summary>
+        Private Shared Function FrontOrClosed(ByVal tableName As String, ByVal isFrontTable As Boolean) As String
+            Return tableName & If(isFrontTable, "Front", "")
+        End Function
+
+        ''' <summary>
+        ''' The first row's text in the column, or "" when there is none.
+        ''' </summary>
+        Private Shared Function FirstText(ByVal dt As DataTable, ByVal columnName As String) As String
+            If dt.Rows.Count = 0 OrElse IsDBNull(dt.Rows(0)(columnName)) Then
+                Return ""
             End If
-            Return "OrderTransaction"
+            Return CStr(dt.Rows(0)(columnName))
         End Function
 
         Public Shared Function GetTransactionDetail(ByVal dbUtil As CDBUtil, ByVal conn As MySqlConnection, ByVal transID As Integer, ByVal transComID As Integer, ByVal isFrontTable As Boolean) As DataTable
-            Return ListData(conn, Nothing, "Select * From " & TransactionTable(isFrontTable) & " Where TransactionID = @p0 AND ComputerID = @p1", transID, transComID)
+            Return ListData(conn, Nothing, "Select * From " & FrontOrClosed("OrderTransaction", isFrontTable) & " Where TransactionID = @p0 AND ComputerID = @p1", transID, transComID)
         End Function
 
         ''' <summary>
@@ -58,23 +68,15 @@ Namespace POSDBSQLFront
         End Function
 
         Public Shared Function GetTransactionName(ByVal dbUtil As CDBUtil, ByVal conn As MySqlConnection, ByVal transID As Integer, ByVal transComID As Integer, ByVal isFrontTable As Boolean) As String
-            Dim dt As DataTable = GetTransactionDetail(dbUtil, conn, transID, transComID, isFrontTable)
-            If dt.Rows.Count = 0 OrElse IsDBNull(dt.Rows(0)("TransactionName")) Then
-                Return ""
-            End If
-            Return CStr(dt.Rows(0)("TransactionName"))
+            Return FirstText(GetTransactionDetail(dbUtil, conn, transID, transComID, isFrontTable), "TransactionName")
         End Function
 
         Public Shared Function GetNameAndNumberOfCustomer(ByVal dbUtil As CDBUtil, ByVal conn As MySqlConnection, ByVal transID As Integer, ByVal transComID As Integer, ByVal isFrontTable As Boolean) As DataTable
-            Return ListData(conn, Nothing, "Select TransactionName, NoCustomer From " & TransactionTable(isFrontTable) & " Where TransactionID = @p0 AND ComputerID = @p1", transID, transComID)
+            Return ListData(conn, Nothing, "Select TransactionName, NoCustomer From " & FrontOrClosed("OrderTransaction", isFrontTable) & " Where TransactionID = @p0 AND ComputerID = @p1", transID, transComID)
         End Function
 
         Public Shared Function GetTableName(ByVal dbUtil As CDBUtil, ByVal conn As MySqlConnection, ByVal tableID As Integer) As String
-            Dim dt As DataTable = ListData(conn, Nothing, "Select TableName From TableNo Where TableID = @p0", tableID)
-            If dt.Rows.Count = 0 OrElse IsDBNull(dt.Rows(0)("TableName")) Then
-                Return ""
-            End If
-            Return CStr(dt.Rows(0)("TableName"))
+            Return FirstText(ListData(conn, Nothing, "Select TableName From TableNo Where TableID = @p0", tableID), "TableName")
         End Function
 
         ''' <summary>
@@ -85,11 +87,7 @@ Namespace POSDBSQLFront
         End Function
 
         Public Shared Function ListOtherIncomeDetail(ByVal dbUtil As CDBUtil, ByVal conn As MySqlConnection, ByVal transID As Integer, ByVal transComID As Integer, ByVal isFrontTable As Boolean) As DataTable
-            Dim incomeTable As String = "OrderOtherIncome"
-            If isFrontTable Then
-                incomeTable = "OrderOtherIncomeFront"
-            End If
-            Return ListData(conn, Nothing, "Select * From " & incomeTable & " Where TransactionID = @p0 AND ComputerID = @p1 Order by OtherIncomeID", transID, transComID)
+            Return ListData(conn, Nothing, "Select * From " & FrontOrClosed("OrderOtherIncome", isFrontTable) & " Where TransactionID = @p0 AND ComputerID = @p1 Order by OtherIncomeID", transID, transComID)
         End Function
 
         Public Shared Function ListDepositOtherIncomeDetail(ByVal dbUtil As CDBUtil, ByVal conn As MySqlConnection, ByVal transID As Integer, ByVal transComID As Integer) As DataTable
@@ -100,11 +98,7 @@ Namespace POSDBSQLFront
         ''' True when the transaction was paid with a PTT loyalty card (smart card 13, card type 2).
         ''' </summary>
         Public Shared Function PTT_TransactionHasLoyaltyCard(ByVal dbUtil As CDBUtil, ByVal conn As MySqlConnection, ByVal transID As Integer, ByVal transComID As Integer, ByVal isFrontTable As Boolean) As Boolean
-            Dim payTable As String = "PayDetail"
-            If isFrontTable Then
-                payTable = "PayDetailFront"
-            End If
-            Return ListData(conn, Nothing, "Select PayDetailID From " & payTable & " Where TransactionID = @p0 AND ComputerID = @p1 AND SmartCardID = 13 AND CreditCardType = 2", _
+            Return ListData(conn, Nothing, "Select PayDetailID From " & FrontOrClosed("PayDetail", isFrontTable) & " Where TransactionID = @p0 AND ComputerID = @p1 AND SmartCardID = 13 AND CreditCardType = 2", _
                             transID, transComID).Rows.Count > 0
         End Function
 

@@ -41,18 +41,10 @@ Public Class CloneTests
         AddBill(4, 128, statusID:=5, saleMode:=2)
         AddLine(4, 1, 101, 1, 150, productSetType:=18)
         Exec("INSERT INTO HistoryOfCreateTransactionFromVoidTransaction VALUES (3, 1, 30, 1, 2)")
-        Dim pickAndClone = Function(index As Integer) OnScreen(Sub(form)
-                                                                   Dim bills As ListView = Ctl(Of ListView)(form, "lvwBillNumber")
-                                                                   AssertEqual("AB032017/126,AB032017/128", String.Join(",", bills.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text)), "Bills offered")
-                                                                   For Each item As ListViewItem In bills.Items
-                                                                       item.Selected = (item.Index = index)
-                                                                   Next
-                                                                   Ctl(Of Button)(form, "cmdSelectBill").PerformClick()
-                                                                   Click(form, "xcmdCloneTransaction")
-                                                               End Sub)
         Answer(Press("cmdSearchBill"),
-               pickAndClone(0), Reply(FAILED, DialogResult.OK),
-               pickAndClone(1), Reply(FAILED, DialogResult.OK),
+               OnScreen(Sub(form) AssertEqual("AB032017/126,AB032017/128", ListedReceipts(form), "Bills offered")),
+               SelectBill(0), Press("xcmdCloneTransaction"), Reply(FAILED, DialogResult.OK),
+               SelectBill(1), Press("xcmdCloneTransaction"), Reply(FAILED, DialogResult.OK),
                Press("cmdClose"))
         POSModule.CloneTransaction(2, New Data_POSAuthorize, transID, comID, receiptNo, alreadySubmitted)
         CheckAnswered()

@@ -204,6 +204,25 @@ Public MustInherit Class TestCase
                End Function
     End Function
 
+    ''' <summary>
+    ''' The receipt numbers in the screen's bill list, joined with commas.
+    ''' </summary>
+    Protected Shared Function ListedReceipts(ByVal form As Form) As String
+        Return String.Join(",", Ctl(Of ListView)(form, "lvwBillNumber").Items.Cast(Of ListViewItem).Select(Function(item) item.SubItems(1).Text))
+    End Function
+
+    ''' <summary>
+    ''' Selects the bill at index in the screen's list and presses the select button.
+    ''' </summary>
+    Protected Shared Function SelectBill(ByVal index As Integer) As Func(Of Form, Boolean)
+        Return OnScreen(Sub(form)
+                            For Each item As ListViewItem In Ctl(Of ListView)(form, "lvwBillNumber").Items
+                                item.Selected = (item.Index = index)
+                            Next
+                            Click(form, "cmdSelectBill")
+                        End Sub)
+    End Function
+
     Protected Shared Function Press(ByVal buttonName As String) As Func(Of Form, Boolean)
         Return OnScreen(Sub(form) Click(form, buttonName))
     End Function

@@ -12,15 +12,6 @@ Public Class VoidTests
         Return Ctl(Of ListView)(form, "lvwBillNumber")
     End Function
 
-    Private Shared Function SelectBill(ByVal index As Integer) As Func(Of Form, Boolean)
-        Return OnScreen(Sub(form)
-                            For Each item As ListViewItem In Listed(form).Items
-                                item.Selected = (item.Index = index)
-                            Next
-                            Click(form, "cmdSelectBill")
-                        End Sub)
-    End Function
-
     Public Sub VoidsCashBillFoundByDate()
         AddBill(1, 125)
         AddLine(1, 1, 101, 2, 50)
@@ -99,7 +90,7 @@ Public Class VoidTests
                             Click(form, "cmdSearchBill")
                         End Sub),
                OnScreen(Sub(form)
-                            AssertEqual("OR032017/7", String.Join(",", Listed(form).Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text)), "Bills found")
+                            AssertEqual("OR032017/7", ListedReceipts(form), "Bills found")
                             Click(form, "cmdClose")
                         End Sub))
         POSModule.VoidTransaction(New Data_POSAuthorize)
@@ -242,7 +233,7 @@ Public Class VoidTests
                         End Sub),
                OnScreen(Sub(form)
                             AssertEqual("125", Ctl(Of TextBox)(form, "txtBillRearPart").Text, "Number typed")
-                            AssertEqual("AB032017/125", String.Join(",", Listed(form).Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(1).Text)), "Bills found")
+                            AssertEqual("AB032017/125", ListedReceipts(form), "Bills found")
                             Click(form, "cmdClose")
                         End Sub))
         POSModule.VoidTransaction(New Data_POSAuthorize)
