@@ -50,6 +50,29 @@ Public Class VoidTests
     End Sub
 
     ''' <summary>
+    ''' The void also gives back the vouchers the bill used, voids its credit-money payments after
+    ''' asking, and voids the deposit the bill was made from when told to.
+    ''' </summary>
+    Public Sub VoidsBillWithVoucherCreditMoneyAndDeposit()
+        AddBill(1, 125)
+        AddLine(1, 1, 101, 1, 150)
+        Exec("Update OrderTransaction Set FromDepositTransactionID = 40, FromDepositComputerID = 1 Where TransactionID = 1;" & _
+             "INSERT INTO DepositTransaction(TransactionID, ComputerID, DepositStatus) VALUES (40, 1, 3);" & _
+             "INSERT INTO Vouchers(VoucherID, VoucherTypeID, ComputerID, Used) VALUES (5, 1, 1, 1); INSERT INTO PayByVoucher VALUES (1, 1, 5, 1, 1);" & _
+             "INSERT INTO PayByCreditMoney(CMTransactionID, CMComputerID, TransactionID, ComputerID, PayAmount) VALUES (100, 1, 1, 1, 50)")
+        Answer(Press("cmdSearchBill"), Press("xcmdSubmitVoidBill"),
+               Reply(VOID_BILL, DialogResult.Yes), Reply(VOID_BILL, DialogResult.Yes), Authorize("S07"), Reply(VOID_BILL, DialogResult.Yes),
+               Press("cmdClose"))
+        POSModule.VoidTransaction(New Data_POSAuthorize)
+        CheckAnswered()
+
+        AssertEqual(5, Status(1), "Bill status")
+        AssertEqual(0, Scalar("Select Used From Vouchers"), "Voucher uses")
+        AssertEqual(3, Scalar("Select CreditMoneyStatusID From PayByCreditMoney"), "Credit-money payment")
+        AssertEqual("4 7", Scalar("Select CONCAT(DepositStatus, ' ', UpdateStaffID) From DepositTransaction"), "Deposit the bill was made from")
+    End Sub
+
+    ''' <summary>
     ''' An other-payment receipt, voided on the not-produced path that real-time stock opens.
     ''' </summary>
     Public Sub VoidsOtherPaymentBillAsNotProduced()
