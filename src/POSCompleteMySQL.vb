@@ -1285,7 +1285,7 @@ Friend Class POSCompleteMySQL
         " od.TotalRetailPrice, od.SalePrice, od.TotalPrice,  " & _
         " od.OrderStatusID, od.ProductSetType, od.VATType, s.PositionPrefix, s.PrefixTextPrinting " & _
         "From DepositOrderDetail od, Products p, SaleMode s " & _
-        "Where s.SaleModeID = " & ENumSaleMode.eServingSetProduct & _
+        "Where od.OrderStatusID <> 2 AND s.SaleModeID = " & ENumSaleMode.eServingSetProduct & _
         " AND od.ProductID = p.ProductID AND  " & _
         " od.TransactionID = " & transID & _
          " AND od.ComputerID = " & transComID & _
@@ -1554,7 +1554,7 @@ Friend Class POSCompleteMySQL
                            " Where TransactionID = " & transID & _
                            " AND ComputerID = " & transComID
 
-        validRows = dbUtil.sqlExecute(WSQLCommand, objCnn)
+        validRows = dbUtil.sqlExecute(WSQLCommand, objCnn, objTrans)
 
         Return validRows
     End Function

@@ -251,8 +251,7 @@ Module ReprintAndVoidModule
             ' question. Yes voids that deposit (value 4), No resets its status (value 1), and -1
             ' below means no deposit link. The value is passed as the status to the deposit calls
             ' at 684 and 690.
-            confirmDialogResult = POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.ConfirmDialog(POSLanguageFunction.GetLanguageText(22, 10, "รายการที่ต้องการยกเลิก เป็นรายการที่มาจากการมัดจำ ต้องการให้ยกเลิกการมัดจำนี้ด้วยเลยหรือไม่ ซึ่งถ้ายกเลิกการมัดจำด้วยจะไม่สามารถนำการมัดจำนี้มาทำรายการใหม่"), POSLanguageFunction.GetLanguageText(22, 6, "ยกเลิกบิล"))
-            If confirmDialogResult = Windows.Forms.DialogResult.Yes Then
+            If POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.ConfirmDialog(POSLanguageFunction.GetLanguageText(22, 10, "รายการที่ต้องการยกเลิก เป็นรายการที่มาจากการมัดจำ ต้องการให้ยกเลิกการมัดจำนี้ด้วยเลยหรือไม่ ซึ่งถ้ายกเลิกการมัดจำด้วยจะไม่สามารถนำการมัดจำนี้มาทำรายการใหม่"), POSLanguageFunction.GetLanguageText(22, 6, "ยกเลิกบิล")) = Windows.Forms.DialogResult.Yes Then
                 setNormalNotAutoSendTransactionToKitchen = 4
             Else
                 setNormalNotAutoSendTransactionToKitchen = 1
@@ -554,7 +553,7 @@ Module ReprintAndVoidModule
                 Case 1
                     Dim tmpErrMsg As String = ""
                     If Not POSCAsianFeature.POSCACFeature.VoidCounterServiceInvoiceDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, tmpErrMsg) Then
-                        tmpErrMsg = "Void counter service invoice detail : " & vbLf
+                        tmpErrMsg = "Void counter service invoice detail : " & vbLf & tmpErrMsg
                         POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(tmpErrMsg, POSLanguageFunction.GetLanguageText(22, 1, "ไม่อนุญาตให้แก้ใขบิล"), MessageBoxIcon.Exclamation)
                         POSDBSQLFront.POSUtilSQL.InsertErrorDetail(clsVariable.POSDBUtil, clsVariable.POSConn, tmpErrMsg)
                         Return False
@@ -562,7 +561,7 @@ Module ReprintAndVoidModule
                 Case 2
                     Dim tmpErrMsg As String = ""
                     If Not POSCAsianFeature.POSCACFeature.VoidMemberUsePrivilegeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, tmpErrMsg) Then
-                        tmpErrMsg = "Void use privilege detail : " & vbLf
+                        tmpErrMsg = "Void use privilege detail : " & vbLf & tmpErrMsg
                         POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(tmpErrMsg, POSLanguageFunction.GetLanguageText(22, 1, "ไม่อนุญาตให้แก้ใขบิล"), MessageBoxIcon.Exclamation)
                         POSDBSQLFront.POSUtilSQL.InsertErrorDetail(clsVariable.POSDBUtil, clsVariable.POSConn, tmpErrMsg)
                         Return False
@@ -575,7 +574,7 @@ Module ReprintAndVoidModule
         If cacEDCPayType Then
             Dim tmpErrMsg As String = ""
             If Not POSCAsianFeature.POSCACFeature.VoidCACRedeemPayment(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, tmpErrMsg) Then
-                tmpErrMsg = "Void payment by redeem point : " & vbLf
+                tmpErrMsg = "Void payment by redeem point : " & vbLf & tmpErrMsg
                 POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(tmpErrMsg, POSLanguageFunction.GetLanguageText(22, 1, "ไม่อนุญาตให้แก้ใขบิล"), MessageBoxIcon.Exclamation)
                 POSDBSQLFront.POSUtilSQL.InsertErrorDetail(clsVariable.POSDBUtil, clsVariable.POSConn, tmpErrMsg)
                 Return False
@@ -585,7 +584,7 @@ Module ReprintAndVoidModule
         If POSMainSystemCompany = MainSystemForCompany.CustomCompany_CHAI_CAC2222012 And dtTransDetail.Rows(0).Item("MemberDiscountID") <> 0 Then
             Dim tmpErrMsg As String = ""
             If Not POSCAsianFeature.POSCACFeature.VoidCACRewardPoint(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, tmpErrMsg) Then
-                tmpErrMsg = "Void payment by reward point : " & vbLf
+                tmpErrMsg = "Void payment by reward point : " & vbLf & tmpErrMsg
                 POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(tmpErrMsg, POSLanguageFunction.GetLanguageText(22, 1, "ไม่อนุญาตให้แก้ใขบิล"), MessageBoxIcon.Exclamation)
                 POSDBSQLFront.POSUtilSQL.InsertErrorDetail(clsVariable.POSDBUtil, clsVariable.POSConn, tmpErrMsg)
                 Return False
@@ -716,6 +715,12 @@ Module ReprintAndVoidModule
                                 newTransactionStatus = 13
                         End Select
                     Case Else   'void product only and not send it to sale stock
+                        Select Case voidReceiptType
+                            Case PaymentBy.TotalOneReceiptID
+                                newTransactionStatus = 8
+                            Case PaymentBy.ItemID   'Void other receipt record
+                                newTransactionStatus = 13
+                        End Select
                 End Select
                 POSCompleteMySQL.VoidWholeNotProduceTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, _
                 openSessionConnection, transID, transComID, newTransactionStatus, authorizeVoidBill.AuthorizeStaffID, dateTimeSTwoFormat, authorizeVoidBill.AllReasonText)
@@ -866,9 +871,10 @@ Module ReprintAndVoidModule
                 If Not POSRedeemPoint.POSRewardAndRedeemPoint.Prepaid_VoidTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
                                                                       transID, transComID, _
                                                                       authorizeVoidBill.AuthorizeStaffID, POSCurrentDate, dateTimeSTwoFormat, POSComputerID, prepaidErrMsg) Then
-                    ' A prepaid failure rolls back every write above and returns without showing
-                    ' prepaidErrMsg.
+                    ' A prepaid failure rolls back every write above, reverses the loyalty-point
+                    ' void as the Catch below does, and returns without showing prepaidErrMsg.
                     openSessionConnection.Rollback()
+                    If hasPTTLoyaltyCardPayment Then POSPTTProperty.PTTLoyalty_ReversalVoidLoyaltyPointTransaction(transID, transComID, True, prepaidErrMsg)
                     Return False   'Error For Improve Prepaid
                 End If
             End If
@@ -1725,8 +1731,8 @@ Module ReprintAndVoidModule
             dtTotalDetail.Rows(0).Item("TransactionExcludeVAT") + otherIncome + vatOtherIncome
         End If
 
-        ' Exempt VAT is listed and subtracted from the total, but only when the column exists.
-        If dtTotalDetail.Columns.Contains("TransactionExemptVAT") Then
+        ' Exempt VAT is listed and subtracted from the total, but only when the column and a row exist.
+        If dtTotalDetail.Columns.Contains("TransactionExemptVAT") And dtTotalDetail.Rows.Count > 0 Then
             exemptVATAmount = CDec(dtTotalDetail.Rows(0).Item("TransactionExemptVAT"))
         Else
             exemptVATAmount = 0

@@ -230,8 +230,8 @@ Partial Class frmDisplayCompleteTransactionDetail
 
                 Me.chkAlreadyPrintCloneOrder.Visible = False
 
-                Me.picReprintTransaction.Visible = True
-                Me.picVoidTransaction.Visible = False
+                Me.picReprintTransaction.Visible = False
+                Me.picVoidTransaction.Visible = True
 
             Case DisplayCompleteTransactionFor.ForCloneTransaction
 

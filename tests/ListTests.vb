@@ -50,7 +50,8 @@ Public Class ListTests
         AddBill(4, 130, saleMode:=4, payPrice:=300)
         AddPay(4, 1, 1, 300)
         Exec("INSERT INTO DepositTransaction(TransactionID, ComputerID, DepositStatus, SalePrice, DepositPrice) VALUES (4, 1, 1, 1000, 300);" & _
-             "INSERT INTO DepositOrderDetail(TransactionID, ComputerID, DepositOrderID, ProductID, Amount, Price, TotalRetailPrice, SalePrice, TotalPrice) VALUES (4, 1, 1, 102, 10, 100, 1000, 1000, 1000)")
+             "INSERT INTO DepositOrderDetail(TransactionID, ComputerID, DepositOrderID, ProductID, Amount, Price, TotalRetailPrice, SalePrice, TotalPrice) VALUES (4, 1, 1, 102, 10, 100, 1000, 1000, 1000);" & _
+             "INSERT INTO DepositOrderDetail(TransactionID, ComputerID, DepositOrderID, ProductID, Amount, Price, TotalRetailPrice, OrderStatusID) VALUES (4, 1, 2, 101, 1, 50, 50, 2)")
 
         AssertEqual("1 Cake 10 1000 / 2 0 0 / 2 0 0 / 2 0 0 / 5 ราคารวมทั้งหมด 0 1000 / 5 มัดจำล่วงหน้า 0 300 / 5 ค้างชำระ 0 700 / 2 0 0 / 5 Cash 0 300", _
                     Describe(POSModule.DisplayPaidOrderDetailList(4, 1)), "Deposit lines")

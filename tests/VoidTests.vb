@@ -51,7 +51,8 @@ Public Class VoidTests
 
     ''' <summary>
     ''' The void also gives back the vouchers the bill used, voids its credit-money payments after
-    ''' asking, and voids the deposit the bill was made from when told to.
+    ''' asking, and voids the deposit the bill was made from when told to. The stock setting's No
+    ''' keeps the bill on the not-produced path whatever the deposit answer.
     ''' </summary>
     Public Sub VoidsBillWithVoucherCreditMoneyAndDeposit()
         AddBill(1, 125)
@@ -60,13 +61,15 @@ Public Class VoidTests
              "INSERT INTO DepositTransaction(TransactionID, ComputerID, DepositStatus) VALUES (40, 1, 3);" & _
              "INSERT INTO Vouchers(VoucherID, VoucherTypeID, ComputerID, Used) VALUES (5, 1, 1, 1); INSERT INTO PayByVoucher VALUES (1, 1, 5, 1, 1);" & _
              "INSERT INTO PayByCreditMoney(CMTransactionID, CMComputerID, TransactionID, ComputerID, PayAmount) VALUES (100, 1, 1, 1, 50)")
+        clsUtilData.POSShopProperty("IsStockAtRealTime") = 3
+        clsUtilData.POSShopProperty("VoidBillProduceProductOption") = 1
         Answer(Press("cmdSearchBill"), Press("xcmdSubmitVoidBill"),
                Reply(VOID_BILL, DialogResult.Yes), Reply(VOID_BILL, DialogResult.Yes), Authorize("S07"), Reply(VOID_BILL, DialogResult.Yes),
                Press("cmdClose"))
         POSModule.VoidTransaction(New Data_POSAuthorize)
         CheckAnswered()
 
-        AssertEqual(5, Status(1), "Bill status")
+        AssertEqual(8, Status(1), "Bill status")
         AssertEqual(0, Scalar("Select Used From Vouchers"), "Voucher uses")
         AssertEqual(3, Scalar("Select CreditMoneyStatusID From PayByCreditMoney"), "Credit-money payment")
         AssertEqual("4 7", Scalar("Select CONCAT(DepositStatus, ' ', UpdateStaffID) From DepositTransaction"), "Deposit the bill was made from")
