@@ -425,7 +425,7 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
             Case Else
                 optSearchBillByBillNumber.Visible = True
                 cboBillFrontPart.Visible = False
-                lblNothing1.Visible = False
+                lblBillNumberSeparator.Visible = False
                 txtBillRearPart.Visible = False
                 txtBillReferenceNo.Visible = True
 
@@ -440,12 +440,12 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
                 dtpBillStartDate.Value = POSCurrentDate.Date
                 dtpBillEndDate.Value = POSCurrentDate.Date
 
-                lblNothing.Visible = False
+                lblToDate.Visible = False
                 dtpBillStartDate.Enabled = False
                 dtpBillEndDate.Visible = False
 
                 cboBillFrontPart.Visible = False
-                lblNothing1.Visible = False
+                lblBillNumberSeparator.Visible = False
                 txtBillRearPart.Visible = False
 
                 If blnUseBarCode = False Then

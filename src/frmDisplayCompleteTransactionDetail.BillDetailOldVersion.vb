@@ -25,12 +25,12 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
         Dim i As Integer
         Dim dtOtherPayment As DataTable
         Dim dtOtherIncome As DataTable
-        Dim ispricepositive As Integer
-        Dim intCardNewAlias As String
-        ' intCardNewAlias is reused below as the text of each list row.
-        intCardNewAlias = GetTransactionDisplayName(selReceiptIndex)
+        Dim isNoRoundingPrice As Integer
+        Dim rowText As String
+        ' rowText is reused below as the text of each list row.
+        rowText = GetTransactionDisplayName(selReceiptIndex)
 
-        txtCustomerName.Text = intCardNewAlias
+        txtCustomerName.Text = rowText
 
         ' A DBNull PaidTime shows as an empty paid time.
         If Not IsDBNull(dtSearchTransaction.Rows(selReceiptIndex).Item("PaidTime")) Then
@@ -55,11 +55,10 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
         Dim i_Prod As Integer
         Dim i_check As Integer
         Dim dt_check_price_in_set As DataTable
-        Dim arrUpdatePrice1() As DataRow
-        Dim arrUpdatePrice2() As DataRow
-        Dim arrUpdatePrice11() As DataRow
+        Dim arrParentRow() As DataRow
+        Dim arrChildRow() As DataRow
         Dim point_qty As Decimal
-        Dim boo_help_check As Boolean
+        Dim hasProductSetRow As Boolean
         If clsUtilData.POSDisplayPriceAtProductSetParent Then
 
 
@@ -67,41 +66,39 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
             ' with ProductSetType 1, 6 or 7. Set merging is skipped entirely for bills without
             ' such rows.
             For i_Prod = 0 To dtSelectedBillDetail.Rows.Count - 1
-                boo_help_check = False
+                hasProductSetRow = False
                 Select Case dtSelectedBillDetail.Rows(i_Prod)("ProductSetType")
                     Case 1, 6, 7
-                        boo_help_check = True
+                        hasProductSetRow = True
                         Exit For
                     Case Else
                 End Select
             Next
-            If boo_help_check = True Then
+            If hasProductSetRow = True Then
                 dt_check_price_in_set = GetOrderProductLinkDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transID, comID)
                 For i_check = 0 To dt_check_price_in_set.Rows.Count - 1
-                    arrUpdatePrice1 = dtSelectedBillDetail.Select("OrderDetailID = " & dt_check_price_in_set.Rows(i_check)("OrderLinkID"))
-                    arrUpdatePrice2 = dtSelectedBillDetail.Select("OrderDetailID = " & dt_check_price_in_set.Rows(i_check)("OrderDetailID"))
-                    If arrUpdatePrice1.Length <> 0 AndAlso arrUpdatePrice2.Length <> 0 Then
+                    arrParentRow = dtSelectedBillDetail.Select("OrderDetailID = " & dt_check_price_in_set.Rows(i_check)("OrderLinkID"))
+                    arrChildRow = dtSelectedBillDetail.Select("OrderDetailID = " & dt_check_price_in_set.Rows(i_check)("OrderDetailID"))
+                    If arrParentRow.Length <> 0 AndAlso arrChildRow.Length <> 0 Then
                         ' point_qty is the child line's quantity per unit of its parent, so the
                         ' child's per-unit prices are scaled by it while its totals are added as
                         ' they stand. With parent Amount 2, child Amount 4 and child PricePerUnit
                         ' 10, point_qty is 2 and the parent's PricePerUnit grows by 20.
-                        point_qty = arrUpdatePrice2(0)("Amount") / arrUpdatePrice1(0)("Amount")
-                        ' This is the same array as arrUpdatePrice1, so the additions change the
-                        ' parent row inside dtSelectedBillDetail itself.
-                        arrUpdatePrice11 = arrUpdatePrice1
-                        arrUpdatePrice11(0)("RetailPrice") += arrUpdatePrice2(0)("RetailPrice") * point_qty
-                        arrUpdatePrice11(0)("PricePerUnit") += arrUpdatePrice2(0)("PricePerUnit") * point_qty
-                        arrUpdatePrice11(0)("TotalPrice") += arrUpdatePrice2(0)("TotalPrice")
-                        arrUpdatePrice11(0)("TotalRetailPrice") += arrUpdatePrice2(0)("TotalRetailPrice")
-                        arrUpdatePrice11(0)("SalePrice") += arrUpdatePrice2(0)("SalePrice")
+                        point_qty = arrChildRow(0)("Amount") / arrParentRow(0)("Amount")
+                        ' The additions change the parent row inside dtSelectedBillDetail itself.
+                        arrParentRow(0)("RetailPrice") += arrChildRow(0)("RetailPrice") * point_qty
+                        arrParentRow(0)("PricePerUnit") += arrChildRow(0)("PricePerUnit") * point_qty
+                        arrParentRow(0)("TotalPrice") += arrChildRow(0)("TotalPrice")
+                        arrParentRow(0)("TotalRetailPrice") += arrChildRow(0)("TotalRetailPrice")
+                        arrParentRow(0)("SalePrice") += arrChildRow(0)("SalePrice")
 
                         ' The child's prices are zeroed after being folded into the parent, so the
                         ' TotalPrice and SalePrice sums below count them only once.
-                        arrUpdatePrice2(0)("RetailPrice") = 0
-                        arrUpdatePrice2(0)("PricePerUnit") = 0
-                        arrUpdatePrice2(0)("SalePrice") = 0
-                        arrUpdatePrice2(0)("TotalPrice") = 0
-                        arrUpdatePrice2(0)("TotalRetailPrice") = 0
+                        arrChildRow(0)("RetailPrice") = 0
+                        arrChildRow(0)("PricePerUnit") = 0
+                        arrChildRow(0)("SalePrice") = 0
+                        arrChildRow(0)("TotalPrice") = 0
+                        arrChildRow(0)("TotalRetailPrice") = 0
                     End If
 
 
@@ -125,13 +122,10 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
             lblBillPrice.Text = ""
             Exit Sub
         Else
-            Dim tmp_ItemVATType As Object
-            Dim tmp_OrderStatusID As Object
             For i = 0 To dtSelectedBillDetail.Rows.Count - 1
 
                 ' selectedBill is reused here as the VAT-type suffix added to the product name.
-                tmp_ItemVATType = dtSelectedBillDetail.Rows(i)("VATType")
-                Select Case tmp_ItemVATType
+                Select Case dtSelectedBillDetail.Rows(i)("VATType")
                     Case 0
                         selectedBill = "(n)"
                     Case 1
@@ -141,22 +135,21 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
                     Case Else
                         selectedBill = ""
                 End Select
-                intCardNewAlias = dtSelectedBillDetail.Rows(i)("ProductName") & selectedBill
+                rowText = dtSelectedBillDetail.Rows(i)("ProductName") & selectedBill
 
                 AmountStr = Format(dtSelectedBillDetail.Rows(i)("Amount"), clsUtilData.StringFormat_Amount)
                 pricePerUnitStr = Format(dtSelectedBillDetail.Rows(i)("PricePerUnit"), clsUtilData.StringFormat_Price)
                 totalPriceStr = Format(dtSelectedBillDetail.Rows(i)("TotalPrice"), clsUtilData.StringFormat_Price)
 
-                tmp_OrderStatusID = dtSelectedBillDetail.Rows(i)("OrderStatusID")
                 ' Status 3 and 4 lines are shown in red and left out of every total. Status 1 and
                 ' 5 lines are counted, and any other status is shown in blue without being
                 ' counted.
-                Select Case tmp_OrderStatusID
+                Select Case dtSelectedBillDetail.Rows(i)("OrderStatusID")
                     Case 3, 4
-                        InsertOrderDetailIntoListview(intCardNewAlias, AmountStr, pricePerUnitStr, totalPriceStr, dtSelectedBillDetail.Rows(i)("OrderDetailID"), Color.Red)
+                        InsertOrderDetailIntoListview(rowText, AmountStr, pricePerUnitStr, totalPriceStr, dtSelectedBillDetail.Rows(i)("OrderDetailID"), Color.Red)
                     Case 1, 5
                         'Black Color
-                        InsertOrderDetailIntoListview(intCardNewAlias, AmountStr, pricePerUnitStr, totalPriceStr, dtSelectedBillDetail.Rows(i)("OrderDetailID"), Color.Black)
+                        InsertOrderDetailIntoListview(rowText, AmountStr, pricePerUnitStr, totalPriceStr, dtSelectedBillDetail.Rows(i)("OrderDetailID"), Color.Black)
                         ' At this stage discount_promotion holds gross TotalPrice; it becomes the
                         ' discount only after SalePrice is subtracted below.
                         discount_promotion += dtSelectedBillDetail.Rows(i)("TotalPrice")
@@ -164,7 +157,7 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
                     Case Else
                         ' Free or special case;it has no sale price so not calculate
                         'Blue Color
-                        InsertOrderDetailIntoListview(intCardNewAlias, AmountStr, pricePerUnitStr, totalPriceStr, dtSelectedBillDetail.Rows(i)("OrderDetailID"), Color.Blue)
+                        InsertOrderDetailIntoListview(rowText, AmountStr, pricePerUnitStr, totalPriceStr, dtSelectedBillDetail.Rows(i)("OrderDetailID"), Color.Blue)
                 End Select
             Next
             ' A blank row separates the items from the summary lines.
@@ -179,16 +172,16 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
             ' and totalIncome becomes 430.
             totalIncome -= dtSelectedBillDetail.Rows(0).Item("OtherAmountDiscount")
             If discount_promotion > 0 Then
-                intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 38, "Promotion & Discount :")
+                rowText = POSLanguageFunction.GetLanguageText(23, 38, "Promotion & Discount :")
                 totalPriceStr = Format(discount_promotion, clsUtilData.StringFormat_Price)
-                InsertOrderDetailIntoListview(intCardNewAlias, "", "", totalPriceStr, -1, Color.Black)
+                InsertOrderDetailIntoListview(rowText, "", "", totalPriceStr, -1, Color.Black)
 
             End If
 
             ' Transaction-level charges and VAT are taken from the first detail row only.
             If dtSelectedBillDetail.Rows(0).Item("ServiceCharge") > 0 Then
 
-                intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 39, "Service charge") & " " & Format(dtSelectedBillDetail.Rows(0).Item("ServiceChargePercent"), clsUtilData.StringFormat_Percent) & "%"
+                rowText = POSLanguageFunction.GetLanguageText(23, 39, "Service charge") & " " & Format(dtSelectedBillDetail.Rows(0).Item("ServiceChargePercent"), clsUtilData.StringFormat_Percent) & "%"
                 ' Only when PrintVATInReceipt is 1 and DisplayReceiptVATableType is 2 is the
                 ' service charge shown net. Its VAT then goes into the combined VAT line further
                 ' down; in every other case it is shown including VAT.
@@ -204,7 +197,7 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
                     serviceCharge = (dtSelectedBillDetail.Rows(0).Item("ServiceCharge") + dtSelectedBillDetail.Rows(0).Item("ServiceChargeVAT"))
                 End If
 
-                InsertOrderDetailIntoListview(intCardNewAlias, "", "", Format(serviceCharge, clsUtilData.StringFormat_Price), -1, Color.Black)
+                InsertOrderDetailIntoListview(rowText, "", "", Format(serviceCharge, clsUtilData.StringFormat_Price), -1, Color.Black)
             End If
 
             otherIncome = 0
@@ -218,7 +211,7 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
                         Continue For
                 End Select
 
-                intCardNewAlias = dtOtherIncome.Rows(i)("DisplayName")
+                rowText = dtOtherIncome.Rows(i)("DisplayName")
                 If clsUtilData.POSShopProperty("PrintVATInReceipt") = 1 Then
 
                     If clsUtilData.POSShopProperty("DisplayReceiptVATableType") = 2 Then
@@ -234,7 +227,7 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
                 ' total adds both.
                 otherIncome += dtOtherIncome.Rows(i)("Income")
                 totalIncomeVAT += dtOtherIncome.Rows(i)("IncomeVAT")
-                InsertOrderDetailIntoListview(intCardNewAlias, "", "", Format(serviceCharge, clsUtilData.StringFormat_Price), -1, Color.Black)
+                InsertOrderDetailIntoListview(rowText, "", "", Format(serviceCharge, clsUtilData.StringFormat_Price), -1, Color.Black)
             Next
 
             ' In VAT mode 2 one "VAT" line sums service charge VAT, exclusive VAT and other income
@@ -243,23 +236,23 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
                 If clsUtilData.POSShopProperty("PrintVATInReceipt") = 1 Then
 
                     If clsUtilData.POSShopProperty("DisplayReceiptVATableType") = 2 Then
-                        intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 40, "VAT")
+                        rowText = POSLanguageFunction.GetLanguageText(23, 40, "VAT")
                         serviceCharge = (dtSelectedBillDetail.Rows(0).Item("ServiceChargeVAT") + dtSelectedBillDetail.Rows(0).Item("TransactionExcludeVAT") + totalIncomeVAT)
                     Else
-                        intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 41, "Exclude VAT")
+                        rowText = POSLanguageFunction.GetLanguageText(23, 41, "Exclude VAT")
                         serviceCharge = dtSelectedBillDetail.Rows(0).Item("TransactionExcludeVAT")
                     End If
                 Else
-                    intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 41, "Exclude VAT")
+                    rowText = POSLanguageFunction.GetLanguageText(23, 41, "Exclude VAT")
                     serviceCharge = dtSelectedBillDetail.Rows(0).Item("TransactionExcludeVAT")
                 End If
-                InsertOrderDetailIntoListview(intCardNewAlias, "", "", Format(serviceCharge, clsUtilData.StringFormat_Price), -1, Color.Black)
+                InsertOrderDetailIntoListview(rowText, "", "", Format(serviceCharge, clsUtilData.StringFormat_Price), -1, Color.Black)
             ElseIf clsUtilData.POSShopProperty("PrintVATInReceipt") = 1 Then
                 If clsUtilData.POSShopProperty("DisplayReceiptVATableType") = 2 Then
-                    intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 40, "VAT")
+                    rowText = POSLanguageFunction.GetLanguageText(23, 40, "VAT")
                     serviceCharge = (dtSelectedBillDetail.Rows(0).Item("ServiceChargeVAT") + totalIncomeVAT)
                     If serviceCharge > 0 Then
-                        InsertOrderDetailIntoListview(intCardNewAlias, "", "", Format(serviceCharge, clsUtilData.StringFormat_Price), -1, Color.Black)
+                        InsertOrderDetailIntoListview(rowText, "", "", Format(serviceCharge, clsUtilData.StringFormat_Price), -1, Color.Black)
                     End If
                 End If
             End If
@@ -270,29 +263,28 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
             ' A missing or DBNull IsNoRoundingPriceForPayment ends up in the Catch and counts as
             ' 0, so the total is rounded.
             Try
-                ispricepositive = dtSelectedBillDetail.Rows(0).Item("IsNoRoundingPriceForPayment")
+                isNoRoundingPrice = dtSelectedBillDetail.Rows(0).Item("IsNoRoundingPriceForPayment")
             Catch ex As Exception
-                ispricepositive = 0
+                isNoRoundingPrice = 0
             End Try
-            If ispricepositive = 0 Then
+            If isNoRoundingPrice = 0 Then
                 totalIncome = pRoMiSeUtil.pRoMiSeUtil.RoundingPrice(serviceCharge, clsUtilData.POSTotalTransactionRoundType, POSTypeClass.RoundTo.None, clsUtilData.POSNoDigitForRoundingDecimal)
             Else
                 totalIncome = serviceCharge
             End If
             ' Show the rounding amount only if there is a difference between total and rounded total
             If serviceCharge <> totalIncome Then
-                intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 61, "Rounding")
+                rowText = POSLanguageFunction.GetLanguageText(23, 61, "Rounding")
                 ' The rounding line shows rounded minus unrounded, so it is negative when the
                 ' total is rounded down.
                 serviceCharge = totalIncome - serviceCharge
-                InsertOrderDetailIntoListview(intCardNewAlias, "", "", Format(serviceCharge, clsUtilData.StringFormat_Price), -1, Color.Black)
+                InsertOrderDetailIntoListview(rowText, "", "", Format(serviceCharge, clsUtilData.StringFormat_Price), -1, Color.Black)
             End If
 
             lblBillPrice.Text = Format(totalIncome, clsUtilData.StringFormat_Price)
             ' Two blank rows separate the totals from the payment lines.
             InsertOrderDetailIntoListview("", "", "", "", -1, Color.Black)
             InsertOrderDetailIntoListview("", "", "", "", -1, Color.Black)
-            Dim tmp_othertypeID As Object
             For i = 0 To dtOtherPayment.Rows.Count - 1
                 ' The DBNull names are replaced with "" in the payment table itself, so the
                 ' concatenations and the Case Else below always get a string.
@@ -302,47 +294,46 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
                 If IsDBNull(dtOtherPayment.Rows(i)("PaidByName")) Then
                     dtOtherPayment.Rows(i)("PaidByName") = ""
                 End If
-                tmp_othertypeID = dtOtherPayment.Rows(i)("PayTypeID")
-                Select Case tmp_othertypeID
+                Select Case dtOtherPayment.Rows(i)("PayTypeID")
                     Case 1
                         'เงินสด
-                        intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 42, "Cash")
+                        rowText = POSLanguageFunction.GetLanguageText(23, 42, "Cash")
 
                     Case 5
-                        intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 43, "Credit : ") & dtOtherPayment.Rows(i)("PaidByName")
+                        rowText = POSLanguageFunction.GetLanguageText(23, 43, "Credit : ") & dtOtherPayment.Rows(i)("PaidByName")
                     Case 6
                         ' Loyalty Card(Reward Point)
-                        intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 67, "จากแต้มสะสม : ") & dtOtherPayment.Rows(i)("PaidByName")
+                        rowText = POSLanguageFunction.GetLanguageText(23, 67, "จากแต้มสะสม : ") & dtOtherPayment.Rows(i)("PaidByName")
 
 
                     Case 7
                         ' Money Coupon
-                        intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 45, "Money Coupon : ") & dtOtherPayment.Rows(i)("PaidByName")
+                        rowText = POSLanguageFunction.GetLanguageText(23, 45, "Money Coupon : ") & dtOtherPayment.Rows(i)("PaidByName")
                     Case 3
                         'Smartcard
-                        intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 46, "Smartcard ID :") & dtOtherPayment.Rows(i)("SmartCardID")
+                        rowText = POSLanguageFunction.GetLanguageText(23, 46, "Smartcard ID :") & dtOtherPayment.Rows(i)("SmartCardID")
                     Case 9
                         'Prepaid
-                        intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 47, "Prepaid : ") & dtOtherPayment.Rows(i)("PaidByName")
+                        rowText = POSLanguageFunction.GetLanguageText(23, 47, "Prepaid : ") & dtOtherPayment.Rows(i)("PaidByName")
                     Case 4
-                        intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 48, "Cheque : ") & dtOtherPayment.Rows(i)("ChequeNumber")
+                        rowText = POSLanguageFunction.GetLanguageText(23, 48, "Cheque : ") & dtOtherPayment.Rows(i)("ChequeNumber")
                     Case 2
                         If Not IsDBNull(dtOtherPayment.Rows(i)("CreditCardTypeName")) Then
-                            intCardNewAlias = dtOtherPayment.Rows(i)("CreditCardTypeName")
+                            rowText = dtOtherPayment.Rows(i)("CreditCardTypeName")
                         Else
-                            intCardNewAlias = POSLanguageFunction.GetLanguageText(23, 49, "Credit card : ")
+                            rowText = POSLanguageFunction.GetLanguageText(23, 49, "Credit card : ")
                         End If
-                        intCardNewAlias = intCardNewAlias & (" " & dtOtherPayment.Rows(i)("CreditcardNo"))
+                        rowText = rowText & (" " & dtOtherPayment.Rows(i)("CreditcardNo"))
                     Case Else
-                        intCardNewAlias = dtOtherPayment.Rows(i)("DisplayName")
+                        rowText = dtOtherPayment.Rows(i)("DisplayName")
                 End Select
                 ' For any pay type other than 3 with a non-zero SmartCardType, the label built
                 ' above may be replaced by the configured payment display name.
                 If (dtOtherPayment.Rows(i)("PayTypeID") <> 3 And dtOtherPayment.Rows(i)("SmartCardType") <> 0) _
                 AndAlso IsDisplayNameFromOriginalPayment(clsVariable.POSDBUtil, clsVariable.POSConn, CInt(dtOtherPayment.Rows(i)("SmartCardType"))) Then
-                    intCardNewAlias = GetPaymentDisplayName(clsVariable.POSDBUtil, clsVariable.POSConn, CInt(dtOtherPayment.Rows(i)("SmartCardType")))
+                    rowText = GetPaymentDisplayName(clsVariable.POSDBUtil, clsVariable.POSConn, CInt(dtOtherPayment.Rows(i)("SmartCardType")))
                 End If
-                InsertOrderDetailIntoListview(intCardNewAlias, "", "", Format(dtOtherPayment.Rows(i)("Amount"), clsUtilData.StringFormat_Price), -1, Color.Black)
+                InsertOrderDetailIntoListview(rowText, "", "", Format(dtOtherPayment.Rows(i)("Amount"), clsUtilData.StringFormat_Price), -1, Color.Black)
             Next
 
         End If

@@ -30,7 +30,7 @@ Partial Class frmDisplayCompleteTransactionDetail
         Me.Close()
     End Sub
 
-    Private Sub xcmdSearchBill_ButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSearchBill.Click
+    Private Sub cmdSearchBill_ButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSearchBill.Click
         Const ALL_RECEIPT_TYPE As String = " "
         Dim strAllowReceiptType As String
         Dim receiptHeaderColor As System.Drawing.Color
@@ -44,7 +44,7 @@ Partial Class frmDisplayCompleteTransactionDetail
         Dim tmppaiddate As String
         Dim tmptableno As String
         Dim tmpReceiptID As String
-        Dim strListTransStatus As String
+        Dim strListReceiptDocType As String
 
         Dim tmpdtFromBill, tmpdtToBill As Date
 
@@ -139,22 +139,22 @@ Partial Class frmDisplayCompleteTransactionDetail
                         tmpReceiptID = ""
                         ' A reference that cannot be parsed leaves an empty table, so the list
                         ' shows no matches.
-                        If RetreiveReceiptNoDetailFromBarCode(tmpReceiptID, tmpReceiptYear, tmpReceiptMonth, tmpReceiptNo) = False Then
+                        If RetrieveReceiptNoDetailFromBarCode(tmpReceiptID, tmpReceiptYear, tmpReceiptMonth, tmpReceiptNo) = False Then
                             'Clear datatable
                             dtSearchTransaction = New DataTable
                         Else
                             Select Case selectSearchReceiptType
                                 Case PaymentBy.Cash
-                                    ' Every cash search sends the same two status IDs as a
+                                    ' Every cash search sends the same two document types as a
                                     ' comma-separated list.
-                                    strListTransStatus = CStr(8) & ", " & CStr(4)
+                                    strListReceiptDocType = CStr(8) & ", " & CStr(4)
                                     dtSearchTransaction = SearchListOfPaidBillByBillNumber(clsVariable.POSDBUtil, clsVariable.POSConn, _
                                                                                               tmpReceiptYear, tmpReceiptMonth, _
                                                                                               tmpReceiptNo, tmpReceiptID, _
                                                                                               POSShopID, _
                                                                                               tmpdtFromBill, tmpdtToBill, _
                                                                                               POSMainProperty("FrontSystemType"), _
-                                                                                              True, strListTransStatus, _
+                                                                                              True, strListReceiptDocType, _
                                                                                               strAllowReceiptType, timeCondition, _
                                                                                               computerCondition, POSCurrentSessionID, POSComputerID)
 
@@ -177,13 +177,13 @@ Partial Class frmDisplayCompleteTransactionDetail
                     Case Else
                         Select Case selectSearchReceiptType
                             Case PaymentBy.Cash
-                                strListTransStatus = CStr(8) & ", " & CStr(4)
+                                strListReceiptDocType = CStr(8) & ", " & CStr(4)
                                 dtSearchTransaction = SearchListOfPaidBillByBillReferenceNo(clsVariable.POSDBUtil, clsVariable.POSConn, _
                                                                          Trim(txtBillReferenceNo.Text), _
                                                                          tmpdtFromBill, tmpdtToBill, _
                                                                          POSShopID, _
                                                                          POSMainProperty("FrontSystemType"), _
-                                                                         True, strListTransStatus, _
+                                                                         True, strListReceiptDocType, _
                                                                          strAllowReceiptType, timeCondition, _
                                                                          computerCondition, POSCurrentSessionID, POSComputerID)
 
@@ -220,7 +220,7 @@ Partial Class frmDisplayCompleteTransactionDetail
                 End If
                 Select Case selectSearchReceiptType
                     Case PaymentBy.Cash
-                        strListTransStatus = CStr(8) & ", " & CStr(4)
+                        strListReceiptDocType = CStr(8) & ", " & CStr(4)
                         dtSearchTransaction = SearchListOfPaidBillByBillNumber(clsVariable.POSDBUtil, clsVariable.POSConn, _
                                                                                   tmpReceiptYear, tmpReceiptMonth, _
                                                                                   tmpReceiptNo, "", _
@@ -228,7 +228,7 @@ Partial Class frmDisplayCompleteTransactionDetail
                                                                                   Nothing, _
                                                                                   Nothing, _
                                                                                   POSMainProperty("FrontSystemType"), _
-                                                                                  True, strListTransStatus, strAllowReceiptType, timeCondition, _
+                                                                                  True, strListReceiptDocType, strAllowReceiptType, timeCondition, _
                                                                                   computerCondition, POSCurrentSessionID, POSComputerID)
 
                     Case PaymentBy.CreditMoney
@@ -254,12 +254,12 @@ Partial Class frmDisplayCompleteTransactionDetail
             If optSearchBillByDate.Checked Then
                 Select Case selectSearchReceiptType
                     Case PaymentBy.Cash
-                        strListTransStatus = CStr(8) & ", " & CStr(4)
+                        strListReceiptDocType = CStr(8) & ", " & CStr(4)
                         dtSearchTransaction = SearchListOfPaidBillByDate(clsVariable.POSDBUtil, clsVariable.POSConn, _
                                                     dtpBillStartDate.Value, _
                                                 dtpBillEndDate.Value, POSShopID, _
                                                 POSMainProperty("FrontSystemType"), _
-                                                True, strListTransStatus, strAllowReceiptType, timeCondition, _
+                                                True, strListReceiptDocType, strAllowReceiptType, timeCondition, _
                                                 computerCondition, POSCurrentSessionID, POSComputerID)
 
                     Case PaymentBy.CreditMoney
@@ -340,7 +340,7 @@ Partial Class frmDisplayCompleteTransactionDetail
                         tmptableno = GetTransactionDisplayName(i)
 
                         ' Older result sets may lack this column, and then the header is black.
-                        ' This test must match the one in xcmdSelectBill_ButtonClick that blocks
+                        ' This test must match the one in cmdSelectBill_ButtonClick that blocks
                         ' actions.
                         If dtSearchTransaction.Columns.Contains("HasFullTaxInvoice") Then
                             'Check if receipt has full tax invoice
@@ -383,7 +383,7 @@ Partial Class frmDisplayCompleteTransactionDetail
             cmdSelectBill.Enabled = True
 
             ' A single match is selected automatically, and PerformClick runs
-            ' xcmdSelectBill_ButtonClick for it.
+            ' cmdSelectBill_ButtonClick for it.
             If dtSearchTransaction.Rows.Count = 1 Then
                 lvwBillNumber.Items(0).Selected = True
                 cmdSelectBill.PerformClick()
@@ -399,7 +399,7 @@ Partial Class frmDisplayCompleteTransactionDetail
 
         ' The item's own text is left empty, so the receipt number lands in SubItems(1), paid time
         ' in 2, table name in 3, transaction ID in 4, computer ID in 5 and shop ID in 6.
-        ' xcmdSelectBill_ButtonClick reads those indices back, so this order and the empty first
+        ' cmdSelectBill_ButtonClick reads those indices back, so this order and the empty first
         ' column must stay as they are.
         tmpListViewItem.SubItems.Add(receiptNo)
         tmpListViewItem.SubItems.Add(paidTime)
@@ -420,7 +420,7 @@ Partial Class frmDisplayCompleteTransactionDetail
         lvwBillNumber.Items.Add(tmpListViewItem)
     End Sub
 
-    Private Sub xcmdSelectBill_ButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvwBillNumber.DoubleClick, cmdSelectBill.Click
+    Private Sub cmdSelectBill_ButtonClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lvwBillNumber.DoubleClick, cmdSelectBill.Click
         Dim errorMsg As String
 
         Dim unverifyStatus As Boolean
@@ -513,7 +513,7 @@ Partial Class frmDisplayCompleteTransactionDetail
     ''' header "AB", month 3, year 2017 and number 125. On any failure it returns False with the
     ''' outputs left empty or zero.
     ''' </summary>
-    Private Function RetreiveReceiptNoDetailFromBarCode(ByRef receiptHeader As String, _
+    Private Function RetrieveReceiptNoDetailFromBarCode(ByRef receiptHeader As String, _
                                                         ByRef receiptYear As Integer, ByRef receiptMonth As Integer, _
                                                         ByRef receiptNo As Integer) As Boolean
         Const POSFRONT_NORMALBILLDIGITLENGTH As Integer = 6

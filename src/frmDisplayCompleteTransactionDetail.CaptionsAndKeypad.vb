@@ -38,9 +38,9 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
                     optSearchBillByBillNumber.Text = POSLanguageFunction.GetLanguageText(23, 5, "ค้นหาจากเลขที่บิล")
                 End If
         End Select
-        lblNothing.Text = POSLanguageFunction.GetLanguageText(23, 6, "ถึง")
+        lblToDate.Text = POSLanguageFunction.GetLanguageText(23, 6, "ถึง")
         ' Separator between the two bill-number parts is a fixed "/" and is not localized.
-        lblNothing1.Text = "/"
+        lblBillNumberSeparator.Text = "/"
 
         grbDisplayTransactionDetail.Text = POSLanguageFunction.GetLanguageText(23, 7, "รายละเอียดของใบเสร็จที่เลือก")
         lblReceiptNumber.Text = POSLanguageFunction.GetLanguageText(23, 8, "เลขที่ใบเสร็จ :")

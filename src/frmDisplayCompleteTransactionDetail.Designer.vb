@@ -1,7 +1,7 @@
 Partial Class frmDisplayCompleteTransactionDetail
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents lblNothing1 As System.Windows.Forms.Label
+    Friend WithEvents lblBillNumberSeparator As System.Windows.Forms.Label
     Friend WithEvents txtBillRearPart As System.Windows.Forms.TextBox
     Friend WithEvents lvwBillNumber As System.Windows.Forms.ListView
     Friend WithEvents lvwShowBillDetail As System.Windows.Forms.ListView

@@ -8,9 +8,9 @@ Partial Class frmDisplayCompleteTransactionDetail
     Private Sub InitializeComponent()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmDisplayCompleteTransactionDetail))
         Me.dtpBillEndDate = New System.Windows.Forms.DateTimePicker()
-        Me.lblNothing = New System.Windows.Forms.Label()
+        Me.lblToDate = New System.Windows.Forms.Label()
         Me.cboBillFrontPart = New System.Windows.Forms.ComboBox()
-        Me.lblNothing1 = New System.Windows.Forms.Label()
+        Me.lblBillNumberSeparator = New System.Windows.Forms.Label()
         Me.txtBillRearPart = New System.Windows.Forms.TextBox()
         Me.lvwBillNumber = New System.Windows.Forms.ListView()
         Me.chdNo = New System.Windows.Forms.ColumnHeader()
@@ -93,16 +93,16 @@ Partial Class frmDisplayCompleteTransactionDetail
         Me.dtpBillEndDate.TabIndex = 1
         Me.dtpBillEndDate.Value = New Date(2003, 3, 27, 15, 21, 55, 593)
         '
-        'lblNothing
+        'lblToDate
         '
-        Me.lblNothing.BackColor = System.Drawing.Color.Transparent
-        Me.lblNothing.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(222, Byte))
-        Me.lblNothing.ForeColor = System.Drawing.Color.Navy
-        Me.lblNothing.Location = New System.Drawing.Point(155, 63)
-        Me.lblNothing.Name = "lblNothing"
-        Me.lblNothing.Size = New System.Drawing.Size(32, 24)
-        Me.lblNothing.TabIndex = 62
-        Me.lblNothing.Text = "ถึง"
+        Me.lblToDate.BackColor = System.Drawing.Color.Transparent
+        Me.lblToDate.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(222, Byte))
+        Me.lblToDate.ForeColor = System.Drawing.Color.Navy
+        Me.lblToDate.Location = New System.Drawing.Point(155, 63)
+        Me.lblToDate.Name = "lblToDate"
+        Me.lblToDate.Size = New System.Drawing.Size(32, 24)
+        Me.lblToDate.TabIndex = 62
+        Me.lblToDate.Text = "ถึง"
         '
         'cboBillFrontPart
         '
@@ -115,16 +115,16 @@ Partial Class frmDisplayCompleteTransactionDetail
         Me.cboBillFrontPart.Size = New System.Drawing.Size(120, 27)
         Me.cboBillFrontPart.TabIndex = 2
         '
-        'lblNothing1
+        'lblBillNumberSeparator
         '
-        Me.lblNothing1.BackColor = System.Drawing.Color.Transparent
-        Me.lblNothing1.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(222, Byte))
-        Me.lblNothing1.ForeColor = System.Drawing.Color.Navy
-        Me.lblNothing1.Location = New System.Drawing.Point(320, 93)
-        Me.lblNothing1.Name = "lblNothing1"
-        Me.lblNothing1.Size = New System.Drawing.Size(16, 24)
-        Me.lblNothing1.TabIndex = 65
-        Me.lblNothing1.Text = "/"
+        Me.lblBillNumberSeparator.BackColor = System.Drawing.Color.Transparent
+        Me.lblBillNumberSeparator.Font = New System.Drawing.Font("Tahoma", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(222, Byte))
+        Me.lblBillNumberSeparator.ForeColor = System.Drawing.Color.Navy
+        Me.lblBillNumberSeparator.Location = New System.Drawing.Point(320, 93)
+        Me.lblBillNumberSeparator.Name = "lblBillNumberSeparator"
+        Me.lblBillNumberSeparator.Size = New System.Drawing.Size(16, 24)
+        Me.lblBillNumberSeparator.TabIndex = 65
+        Me.lblBillNumberSeparator.Text = "/"
         '
         'txtBillRearPart
         '
@@ -479,9 +479,9 @@ Partial Class frmDisplayCompleteTransactionDetail
         Me.grbSearchCompleteTransactionDetail.Controls.Add(Me.cmdSearchBill)
         Me.grbSearchCompleteTransactionDetail.Controls.Add(Me.dtpBillStartDate)
         Me.grbSearchCompleteTransactionDetail.Controls.Add(Me.optSearchBillByDate)
-        Me.grbSearchCompleteTransactionDetail.Controls.Add(Me.lblNothing1)
+        Me.grbSearchCompleteTransactionDetail.Controls.Add(Me.lblBillNumberSeparator)
         Me.grbSearchCompleteTransactionDetail.Controls.Add(Me.dtpBillEndDate)
-        Me.grbSearchCompleteTransactionDetail.Controls.Add(Me.lblNothing)
+        Me.grbSearchCompleteTransactionDetail.Controls.Add(Me.lblToDate)
         Me.grbSearchCompleteTransactionDetail.Controls.Add(Me.cmdSelectBill)
         Me.grbSearchCompleteTransactionDetail.Controls.Add(Me.lvwBillNumber)
         Me.grbSearchCompleteTransactionDetail.Controls.Add(Me.cboBillFrontPart)

@@ -21,7 +21,7 @@ Partial Class frmDisplayCompleteTransactionDetail
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents lblNothing As System.Windows.Forms.Label
+    Friend WithEvents lblToDate As System.Windows.Forms.Label
     Friend WithEvents chdVoidBillNumber As System.Windows.Forms.ColumnHeader
     Friend WithEvents chdVoidStatus As System.Windows.Forms.ColumnHeader
     Friend WithEvents chdVoidProductName As System.Windows.Forms.ColumnHeader
@@ -81,7 +81,7 @@ Partial Class frmDisplayCompleteTransactionDetail
     Private Const POSITION_TOTALPRICE As Integer = 4
     Private Const POSITION_ORDERID As Integer = 5
     Private Const POSITION_ORDERSTATUSID As Integer = 6
-    Private Const POSITION_SALEPRCE As Integer = 7
+    Private Const POSITION_SALEPRICE As Integer = 7
     Private Const POSITION_VATTYPE As Integer = 8
 
 
