@@ -108,7 +108,7 @@ Public Class POSReprintAndVoid
 
     Public Function SearchTransactionListFromCustomerID(ByVal customerID As Integer, ByVal noOfRowForDisplay As Integer) As List(Of Data_PaidTransactionDetail)
         ' Comma-separated status codes, here "2, 11", passed as one string to the search.
-        Dim tmpCompleteSaleStatus As String = CStr(2) & ", " & CStr(11)
+        Dim tmpCompleteSaleStatus As String = CStr(ReceiptType.ReceivedChange) & ", " & CStr(ReceiptType.NormalGiveCash)
         Dim tmpExcludeTransID As String = ""
         Dim tmpDt As DataTable = POSCompleteMySQL.SearchListOfDeliveryBillByCustomerID(clsVariable.POSDBUtil, clsVariable.POSConn, clsUtilData.POSShopID, CInt(clsUtilData.POSMainProperty("FrontSystemType")), tmpCompleteSaleStatus, tmpExcludeTransID, customerID, noOfRowForDisplay)
         Return ReprintAndVoidModule.RetrievePaidTransactionDetailList(clsVariable, tmpDt, False)
@@ -117,9 +117,9 @@ Public Class POSReprintAndVoid
     Public Function DisplayPaidOrderDetailList(ByVal transID As Integer, ByVal transComID As Integer) As List(Of Data_PaidOrderDetail)
         Dim tmpSaleTotalAmount As Decimal
         Dim tmpSaleMode As Integer = POSManageTransaction.GetTransactionSaleMode(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, False)
-        ' Comma-separated order status codes, here "8, 4", passed as one string.
-        Dim tmpOrderStatus As String = CStr(8) & ", " & CStr(4)
-        Dim tmpDT As DataTable = POSCompleteMySQL.GetOrderDetailOfPaidTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, clsUtilData.dtOrderTransactionField, transID, transComID, CInt(clsUtilData.POSMainProperty("FrontSystemType")), True, tmpOrderStatus, clsUtilData.GetCurrentLangIDForProductName())
+        ' Comma-separated document types, here "8, 4", passed as one string.
+        Dim tmpPaymentDetailType As String = CStr(PaymentDetailType.Sale) & ", " & CStr(PaymentDetailType.User)
+        Dim tmpDT As DataTable = POSCompleteMySQL.GetOrderDetailOfPaidTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, clsUtilData.dtOrderTransactionField, transID, transComID, CInt(clsUtilData.POSMainProperty("FrontSystemType")), True, tmpPaymentDetailType, clsUtilData.GetCurrentLangIDForProductName())
         Return ReprintAndVoidModule.RetrievePaidOrderDetailList(clsVariable, transID, transComID, tmpSaleMode, tmpDT, tmpSaleTotalAmount)
     End Function
 

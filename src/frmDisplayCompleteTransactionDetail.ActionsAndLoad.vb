@@ -176,7 +176,7 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
             Exit Sub
         End If
 
-        dtCheckTransaction = POSManageTransactionHistory.GetCreateTransactionFromVoidTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, selTransID, selComID, CStr(2))
+        dtCheckTransaction = POSManageTransactionHistory.GetCreateTransactionFromVoidTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, selTransID, selComID, CStr(ReceiptType.ReceivedChange))
         ' Any row returned means a transaction has already been created from this bill, so it
         ' cannot be chosen again.
         If dtCheckTransaction.Rows.Count <> 0 Then
@@ -502,7 +502,7 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
 
             Select Case receiptType
                 Case POSTypeClass.PaymentBy.ByCash
-                    dtYearMonthOfReceiptNumber = POSCompleteMySQL.GetAvailableYearMonthOfReceipt(clsVariable.POSDBUtil, clsVariable.POSConn, 8)
+                    dtYearMonthOfReceiptNumber = POSCompleteMySQL.GetAvailableYearMonthOfReceipt(clsVariable.POSDBUtil, clsVariable.POSConn, PaymentDetailType.Sale)
                 Case POSTypeClass.PaymentBy.CreditMoney
                     dtYearMonthOfReceiptNumber = POSCompleteMySQL.GetAvailableYearMonthOfCreditMoneyReceipt(clsVariable.POSDBUtil, clsVariable.POSConn)
                 Case POSTypeClass.PaymentBy.ByOtherPayment

@@ -46,7 +46,7 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
             Case POSTypeClass.PaymentBy.POS
                 ' For POS receipts this fixed comma-separated value is passed instead of
                 ' strOtherPaymentDocType, with the flag set to True.
-                selectedBill = 8 & ", " & 4
+                selectedBill = POSTypeClass.PaymentDetailType.Sale & ", " & POSTypeClass.PaymentDetailType.User
                 dtSelectedBillDetail = GetOrderDetailOfPaidTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, clsUtilData.dtOrderTransactionField, transID, comID, clsUtilData.POSMainProperty("FrontSystemType"), True, selectedBill, clsUtilData.GetCurrentLangIDForProductName)
             Case POSTypeClass.PaymentBy.Buffet
                 dtSelectedBillDetail = GetOrderDetailOfPaidTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, clsUtilData.dtOrderTransactionField, transID, comID, clsUtilData.POSMainProperty("FrontSystemType"), False, strOtherPaymentDocType, clsUtilData.GetCurrentLangIDForProductName)
@@ -141,13 +141,13 @@ Partial Friend Class frmDisplayCompleteTransactionDetail
                 pricePerUnitStr = Format(dtSelectedBillDetail.Rows(i)("PricePerUnit"), clsUtilData.StringFormat_Price)
                 totalPriceStr = Format(dtSelectedBillDetail.Rows(i)("TotalPrice"), clsUtilData.StringFormat_Price)
 
-                ' Status 3 and 4 lines are shown in red and left out of every total. Status 1 and
-                ' 5 lines are counted, and any other status is shown in blue without being
+                ' Void and Refund lines are shown in red and left out of every total. Pending and
+                ' Served lines are counted, and any other status is shown in blue without being
                 ' counted.
                 Select Case dtSelectedBillDetail.Rows(i)("OrderStatusID")
-                    Case 3, 4
+                    Case POSTypeClass.OrderStatus.Void, POSTypeClass.OrderStatus.Refund
                         InsertOrderDetailIntoListview(rowText, AmountStr, pricePerUnitStr, totalPriceStr, dtSelectedBillDetail.Rows(i)("OrderDetailID"), Color.Red)
-                    Case 1, 5
+                    Case POSTypeClass.OrderStatus.Pending, POSTypeClass.OrderStatus.Served
                         'Black Color
                         InsertOrderDetailIntoListview(rowText, AmountStr, pricePerUnitStr, totalPriceStr, dtSelectedBillDetail.Rows(i)("OrderDetailID"), Color.Black)
                         ' At this stage discount_promotion holds gross TotalPrice; it becomes the

@@ -147,7 +147,7 @@ Partial Class frmDisplayCompleteTransactionDetail
                                 Case PaymentBy.Cash
                                     ' Every cash search sends the same two document types as a
                                     ' comma-separated list.
-                                    strListReceiptDocType = CStr(8) & ", " & CStr(4)
+                                    strListReceiptDocType = CStr(PaymentDetailType.Sale) & ", " & CStr(PaymentDetailType.User)
                                     dtSearchTransaction = SearchListOfPaidBillByBillNumber(clsVariable.POSDBUtil, clsVariable.POSConn, _
                                                                                               tmpReceiptYear, tmpReceiptMonth, _
                                                                                               tmpReceiptNo, tmpReceiptID, _
@@ -177,7 +177,7 @@ Partial Class frmDisplayCompleteTransactionDetail
                     Case Else
                         Select Case selectSearchReceiptType
                             Case PaymentBy.Cash
-                                strListReceiptDocType = CStr(8) & ", " & CStr(4)
+                                strListReceiptDocType = CStr(PaymentDetailType.Sale) & ", " & CStr(PaymentDetailType.User)
                                 dtSearchTransaction = SearchListOfPaidBillByBillReferenceNo(clsVariable.POSDBUtil, clsVariable.POSConn, _
                                                                          Trim(txtBillReferenceNo.Text), _
                                                                          tmpdtFromBill, tmpdtToBill, _
@@ -220,7 +220,7 @@ Partial Class frmDisplayCompleteTransactionDetail
                 End If
                 Select Case selectSearchReceiptType
                     Case PaymentBy.Cash
-                        strListReceiptDocType = CStr(8) & ", " & CStr(4)
+                        strListReceiptDocType = CStr(PaymentDetailType.Sale) & ", " & CStr(PaymentDetailType.User)
                         dtSearchTransaction = SearchListOfPaidBillByBillNumber(clsVariable.POSDBUtil, clsVariable.POSConn, _
                                                                                   tmpReceiptYear, tmpReceiptMonth, _
                                                                                   tmpReceiptNo, "", _
@@ -254,7 +254,7 @@ Partial Class frmDisplayCompleteTransactionDetail
             If optSearchBillByDate.Checked Then
                 Select Case selectSearchReceiptType
                     Case PaymentBy.Cash
-                        strListReceiptDocType = CStr(8) & ", " & CStr(4)
+                        strListReceiptDocType = CStr(PaymentDetailType.Sale) & ", " & CStr(PaymentDetailType.User)
                         dtSearchTransaction = SearchListOfPaidBillByDate(clsVariable.POSDBUtil, clsVariable.POSConn, _
                                                     dtpBillStartDate.Value, _
                                                 dtpBillEndDate.Value, POSShopID, _
@@ -457,10 +457,10 @@ Partial Class frmDisplayCompleteTransactionDetail
         ' Each search row adds exactly one list item, in row order, so the list index is also the
         ' row index into dtSearchTransaction. The status, sale mode and tax-invoice checks below
         ' depend on that match.
-        selTransID = lvwBillNumber.Items(lvwBillNumber.SelectedIndices(0)).SubItems(4).Text
-        selComID = lvwBillNumber.Items(lvwBillNumber.SelectedIndices(0)).SubItems(5).Text
-        selTransShopID = lvwBillNumber.Items(lvwBillNumber.SelectedIndices(0)).SubItems(6).Text
-        selReceiptNo = lvwBillNumber.Items(lvwBillNumber.SelectedIndices(0)).SubItems(1).Text
+        selTransID = lvwBillNumber.Items(lvwBillNumber.SelectedIndices(0)).SubItems(POSITION_TRANSID).Text
+        selComID = lvwBillNumber.Items(lvwBillNumber.SelectedIndices(0)).SubItems(POSITION_COMID).Text
+        selTransShopID = lvwBillNumber.Items(lvwBillNumber.SelectedIndices(0)).SubItems(POSITION_SHOPID).Text
+        selReceiptNo = lvwBillNumber.Items(lvwBillNumber.SelectedIndices(0)).SubItems(POSITION_RECEIPTNO).Text
         ' Status and sale mode come from the table row, not from the list item.
         selTransactionStatus = dtSearchTransaction.Rows(lvwBillNumber.SelectedIndices(0))("TransactionStatusID")
         selSaleMode = CInt(dtSearchTransaction.Rows(lvwBillNumber.SelectedIndices(0))("SaleMode"))
