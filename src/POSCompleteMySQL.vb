@@ -349,21 +349,21 @@ Friend Class POSCompleteMySQL
     End Function
 
     ''' <summary>
-    ''' tableSuffix holds the whole table name, padded with spaces so it stays separated from the
+    ''' tableName holds the whole table name, padded with spaces so it stays separated from the
     ''' keywords around it.
     ''' </summary>
     Public Shared Function SetPackageUpdateDate(ByVal dbUtil As CDBUtil, ByVal objCnn As MySql.Data.MySqlClient.MySqlConnection, ByVal objTrans As MySql.Data.MySqlClient.MySqlTransaction, ByVal packageID As Integer, ByVal productLevelID As Integer, ByVal isTempTable As Boolean, ByVal updateDate As String) As Integer
         Dim WSQLCommand As String
-        Dim tableSuffix As String
+        Dim tableName As String
         Dim validRows As Integer
 
         If isTempTable Then
-            tableSuffix = " PackageDetailTemp "
+            tableName = " PackageDetailTemp "
         Else
-            tableSuffix = " PackageDetail "
+            tableName = " PackageDetail "
         End If
 
-        WSQLCommand = "Update " & tableSuffix & "Set UpdateDate = " & updateDate & "" & "Where PackageID = " & packageID & _
+        WSQLCommand = "Update " & tableName & "Set UpdateDate = " & updateDate & "" & "Where PackageID = " & packageID & _
         " AND ProductLevelID = " & productLevelID
         dbUtil.sqlExecute(WSQLCommand, objCnn, objTrans)
 
@@ -379,7 +379,6 @@ Friend Class POSCompleteMySQL
         Dim WSQLCommand As String
         Dim objList As DataTable
         Dim Loop1 As Integer
-        Dim validRows As Integer
 
         WSQLCommand = "Select PackageID, ProductLevelID From PackageDetail Where TransactionID = " & transID & " AND ComputerID = " & comID
         objList = dbUtil.List(WSQLCommand, objCnn, objTrans)
@@ -412,8 +411,7 @@ Friend Class POSCompleteMySQL
         Dim WSQLCommand As String
         Dim objList As DataTable
         Dim Loop1 As Integer
-        Dim validrows As Integer
-        Dim sqlAddStatusID As String
+        Dim usedSetClause As String
 
         ' Check PayByVoucher
         WSQLCommand = "Select v.VoucherID, v.VoucherTypeID, v.ComputerID, v.Used From " & _
@@ -429,11 +427,11 @@ Friend Class POSCompleteMySQL
             ' The branch is chosen from Used as read before the loop, while Used - 1 is evaluated
             ' by the database at update time.
             If objList.Rows(Loop1)("Used") <= 0 Then
-                sqlAddStatusID = "Used = 0 "
+                usedSetClause = "Used = 0 "
             ElseIf objList.Rows(Loop1)("Used") > 0 Then
-                sqlAddStatusID = "Used = Used - 1 "
+                usedSetClause = "Used = Used - 1 "
             End If
-            WSQLCommand = "Update Vouchers Set " & sqlAddStatusID & _
+            WSQLCommand = "Update Vouchers Set " & usedSetClause & _
             ", UpdateDate = " & updateDate & " " & _
              "Where VoucherID = " & objList.Rows(Loop1)("VoucherID") & _
             " AND VoucherTypeID = " & objList.Rows(Loop1)("VoucherTypeID") & " AND " & _
@@ -523,10 +521,10 @@ Friend Class POSCompleteMySQL
     Public Shared Function ReCalculatePreviousCreditMoneyAfterVoid(ByVal dbUtil As CDBUtil, ByVal objCnn As MySql.Data.MySqlClient.MySqlConnection, ByVal objTrans As MySql.Data.MySqlClient.MySqlTransaction, ByVal transID As Integer, ByVal comID As Integer, ByVal payID As Integer, ByVal previousAmount As Decimal, ByVal updateDateTime As String) As Integer
         Dim WSQLCommand As String
         Dim objList As DataTable
-        Dim Loop1, validRows As Integer
-        Dim WVoidAmount As Decimal
+        Dim Loop1 As Integer
+        Dim WPreviousCreditMoney As Decimal
 
-        WVoidAmount = previousAmount
+        WPreviousCreditMoney = previousAmount
 
         WSQLCommand = "Select CMTransactionID, CMComputerID, PayID, PreviousCreditMoney, PayAmount From PayByCreditMoney Where TransactionID = " & transID _
          & " AND ComputerID = " & comID _
@@ -539,7 +537,7 @@ Friend Class POSCompleteMySQL
 
         For Loop1 = 0 To objList.Rows.Count - 1
             WSQLCommand = "Update PayByCreditMoney Set " & _
-                                                                      "PreviousCreditMoney = " & WVoidAmount & ", " & _
+                                                                      "PreviousCreditMoney = " & WPreviousCreditMoney & ", " & _
                                                                       " UpdateDate = " & updateDateTime & " " & _
                                                                       "Where CMTransactionID = " & objList.Rows(Loop1)("CMTransactionID") & _
                                                                       " AND " & _
@@ -548,7 +546,7 @@ Friend Class POSCompleteMySQL
 
             ' The subtraction comes after the update, so each row stores the balance before its
             ' own payment is taken off.
-            WVoidAmount = WVoidAmount - objList.Rows(Loop1)("PayAmount")
+            WPreviousCreditMoney = WPreviousCreditMoney - objList.Rows(Loop1)("PayAmount")
 
         Next
     End Function
@@ -562,7 +560,7 @@ Friend Class POSCompleteMySQL
                                                   ByVal timeCondition As Integer, ByVal computerCondition As Integer, ByVal currentSessionID As Integer, ByVal searchFromComID As Integer) As DataTable
         Dim selectSQLStatement As String
         Dim objList As DataTable
-        Dim timeSearchFromCondition, computerCondtion, fSystemCondition As String
+        Dim timeSearchFromCondition, computerSearchFromCondition, fSystemCondition As String
 
         Select Case timeCondition
             Case 0
@@ -577,11 +575,11 @@ Friend Class POSCompleteMySQL
 
         Select Case computerCondition
             Case 0
-                computerCondtion = " "
+                computerSearchFromCondition = " "
             Case 1
-                computerCondtion = " AND pc.CloseComputerID = " & searchFromComID & " "
+                computerSearchFromCondition = " AND pc.CloseComputerID = " & searchFromComID & " "
             Case Else
-                computerCondtion = ""
+                computerSearchFromCondition = ""
         End Select
 
         If fSystemType = eFrontSystemType.eFrontBackSystemType Then
@@ -604,7 +602,7 @@ Friend Class POSCompleteMySQL
             "Where pc.ReceiptYear <> 0 AND pc.ReceiptMonth <> 0 AND dt.ShopID = 0 AND ot.ShopID = " & curShopID & _
                 " AND CreditMoneyStatusID = 2" & _
                 " AND   pc.PayDate >= " & FormatDateForMySQL(startDate) & " AND  pc.PayDate <= " & FormatDateForMySQL(endDate) & _
-            fSystemCondition & timeSearchFromCondition & computerCondtion & " Order by pc.ReceiptYear, pc.ReceiptMonth, pc.ReceiptID "
+            fSystemCondition & timeSearchFromCondition & computerSearchFromCondition & " Order by pc.ReceiptYear, pc.ReceiptMonth, pc.ReceiptID "
 
         objList = dbUtil.List(selectSQLStatement, objCnn)
 
@@ -615,11 +613,11 @@ Friend Class POSCompleteMySQL
     ''' Year, month and receipt number filters are added only when greater than zero, so 0 in any of
     ''' them means no filter on that part.
     ''' </summary>
-    Public Shared Function SearchListOfCreditMoneyByBillNumber(ByVal dbUtil As CDBUtil, ByVal objCnn As MySql.Data.MySqlClient.MySqlConnection, ByVal intYear As Integer, ByVal intMonth As Integer, ByVal intRear As Integer, ByVal curShopID As Integer, ByVal fSystemType As Integer, _
+    Public Shared Function SearchListOfCreditMoneyByBillNumber(ByVal dbUtil As CDBUtil, ByVal objCnn As MySql.Data.MySqlClient.MySqlConnection, ByVal intYear As Integer, ByVal intMonth As Integer, ByVal intReceiptNo As Integer, ByVal curShopID As Integer, ByVal fSystemType As Integer, _
                                                   ByVal timeCondition As Integer, ByVal computerCondition As Integer, ByVal currentSessionID As Integer, ByVal searchFromComID As Integer) As DataTable
         Dim selectSQLStatement As String
         Dim objList As DataTable
-        Dim timeSearchFromCondition, computerCondtion, fSystemCondition As String
+        Dim timeSearchFromCondition, computerSearchFromCondition, fSystemCondition As String
 
         Select Case timeCondition
             Case 0
@@ -634,11 +632,11 @@ Friend Class POSCompleteMySQL
 
         Select Case computerCondition
             Case 0
-                computerCondtion = " "
+                computerSearchFromCondition = " "
             Case 1
-                computerCondtion = " AND pc.CloseComputerID = " & searchFromComID & " "
+                computerSearchFromCondition = " AND pc.CloseComputerID = " & searchFromComID & " "
             Case Else
-                computerCondtion = ""
+                computerSearchFromCondition = ""
         End Select
 
         If fSystemType = eFrontSystemType.eFrontBackSystemType Then
@@ -661,7 +659,7 @@ Friend Class POSCompleteMySQL
             "Where ot.ShopID = " & curShopID & " AND dt.ShopID = 0 AND   ot.TransactionStatusID IN (2" _
                  & ") AND CreditMoneyStatusID = 2 AND pc.ReceiptYear <> 0 AND   " _
                   & "pc.ReceiptMonth <> 0 " _
-            & fSystemCondition & timeSearchFromCondition & computerCondtion
+            & fSystemCondition & timeSearchFromCondition & computerSearchFromCondition
 
         If intYear > 0 Then
             selectSQLStatement = selectSQLStatement & " AND pc.ReceiptYear = " & intYear
@@ -671,8 +669,8 @@ Friend Class POSCompleteMySQL
             selectSQLStatement = selectSQLStatement & " AND pc.ReceiptMonth = " & intMonth
         End If
 
-        If intRear > 0 Then
-            selectSQLStatement = selectSQLStatement & " AND pc.ReceiptID = " & intRear
+        If intReceiptNo > 0 Then
+            selectSQLStatement = selectSQLStatement & " AND pc.ReceiptID = " & intReceiptNo
         End If
 
         selectSQLStatement = selectSQLStatement & " Order by pc.ReceiptYear, pc.ReceiptMonth, pc.ReceiptID "
@@ -691,7 +689,7 @@ Friend Class POSCompleteMySQL
                                                   ByVal timeCondition As Integer, ByVal computerCondition As Integer, ByVal currentSessionID As Integer, ByVal searchFromComID As Integer) As DataTable
         Dim selectSQLStatement As String
         Dim objList As DataTable
-        Dim timeSearchFromCondition, computerCondtion, fSystemCondition As String
+        Dim timeSearchFromCondition, computerSearchFromCondition, fSystemCondition As String
 
         ' timeCondition 0, 1 and any unknown value add no filter. Only 2 limits the search to the
         ' current session closed on searchFromComID. computerCondition 1 limits it to bills closed
@@ -710,11 +708,11 @@ Friend Class POSCompleteMySQL
 
         Select Case computerCondition
             Case 0
-                computerCondtion = " "
+                computerSearchFromCondition = " "
             Case 1
-                computerCondtion = " AND ot.CloseComputerID = " & searchFromComID & " "
+                computerSearchFromCondition = " AND ot.CloseComputerID = " & searchFromComID & " "
             Case Else
-                computerCondtion = ""
+                computerSearchFromCondition = ""
         End Select
 
 
@@ -737,14 +735,14 @@ Friend Class POSCompleteMySQL
             " ot.DocType = dt.DocumentTypeID AND dt.LangID = 1 LEFT OUTER JOIN Staffs s ON s.StaffID = ot.PaidStaffID LEFT OUTER JOIN TableNo t ON ot.TableID = t.TableID AND ot.TableID <> 0 Where ot.TransactionStatusID IN (" & transStatus _
             & ") AND   ot.DocType IN (" & receiptDocType & ") AND ot.ReceiptYear <> 0 AND ot.ReceiptMonth <> 0 AND ot.ReceiptID <> 0 AND   ot.ShopID = " _
              & curShopID & " AND SaleDate >= " & FormatDateForMySQL(startDate) & "" _
-             & " AND   SaleDate <= " & FormatDateForMySQL(endDate) & fSystemCondition & timeSearchFromCondition & computerCondtion _
+             & " AND   SaleDate <= " & FormatDateForMySQL(endDate) & fSystemCondition & timeSearchFromCondition & computerSearchFromCondition _
              & " Order by DocumentTypeHeader, ReceiptYear, ReceiptMonth, ReceiptID "
         Else
             selectSQLStatement = "Select dt.DocumentTypeHeader, s.StaffCode, s.StaffFirstName, s.StaffLastName, t.TableName, ot.* From OrderTransaction ot INNER JOIN DocumentType dt ON " & _
             " ot.DocType = dt.DocumentTypeID AND dt.LangID = 1 LEFT OUTER JOIN Staffs s ON s.StaffID = ot.PaidStaffID LEFT OUTER JOIN TableNo t ON ot.TableID = t.TableID AND ot.TableID <> 0 Where ot.TransactionStatusID IN (" & transStatus _
             & ") AND  ot.DocType IN (" & receiptDocType & ") AND ot.ReceiptYear <> 0 AND ot.ReceiptMonth <> 0 AND ot.ReceiptID <> 0 AND  ot.ShopID = " _
               & curShopID & " AND ot.ShopID = dt.ShopID AND  SaleDate >= " & FormatDateForMySQL(startDate) & "" _
-             & " AND SaleDate <= " & FormatDateForMySQL(endDate) & " " & timeSearchFromCondition & computerCondtion _
+             & " AND SaleDate <= " & FormatDateForMySQL(endDate) & " " & timeSearchFromCondition & computerSearchFromCondition _
              & " Order by DocumentTypeHeader, ReceiptYear, ReceiptMonth, ReceiptID "
         End If
 
@@ -762,7 +760,7 @@ Friend Class POSCompleteMySQL
                                                   ByVal timeCondition As Integer, ByVal computerCondition As Integer, ByVal currentSessionID As Integer, ByVal searchFromComID As Integer) As DataTable
         Dim selectSQLStatement As String
         Dim objList As DataTable
-        Dim timeSearchFromCondition, computerCondtion, fSystemCondition As String
+        Dim timeSearchFromCondition, computerSearchFromCondition, fSystemCondition As String
 
         Select Case timeCondition
             Case 0
@@ -777,11 +775,11 @@ Friend Class POSCompleteMySQL
 
         Select Case computerCondition
             Case 0
-                computerCondtion = " "
+                computerSearchFromCondition = " "
             Case 1
-                computerCondtion = " AND ot.CloseComputerID = " & searchFromComID & " "
+                computerSearchFromCondition = " AND ot.CloseComputerID = " & searchFromComID & " "
             Case Else
-                computerCondtion = ""
+                computerSearchFromCondition = ""
         End Select
 
         If isReceiptByComputerID Then
@@ -795,13 +793,13 @@ Friend Class POSCompleteMySQL
 
             selectSQLStatement = "Select dt.DocumentTypeHeader, s.StaffCode, s.StaffFirstName, s.StaffLastName, t.TableName, ot.* From OrderTransaction ot INNER JOIN DocumentType dt ON " & _
             " ot.DocType = dt.DocumentTypeID AND dt.LangID = 1 LEFT OUTER JOIN Staffs s ON s.StaffID = ot.PaidStaffID LEFT OUTER JOIN TableNo t ON ot.TableID = t.TableID AND ot.TableID <> 0 Where ot.ShopID = " & curShopID & " AND   dt.ShopID = 0 AND ot.DocType IN (" & receiptDocType & ") AND ot.TransactionStatusID IN (" & transStatus & ") AND   ot.ReceiptYear <> 0 AND ot.ReceiptMonth <> 0 " _
-                 & fSystemCondition & timeSearchFromCondition & computerCondtion
+                 & fSystemCondition & timeSearchFromCondition & computerSearchFromCondition
         Else
             ' Without receipt numbering by computer, only document types of the transaction's own
             ' shop with ComputerID 0 match, and fSystemType is not used.
             selectSQLStatement = "Select dt.DocumentTypeHeader, s.StaffCode, s.StaffFirstName, s.StaffLastName, t.TableName, ot.* From OrderTransaction ot INNER JOIN DocumentType dt ON " & _
             " ot.DocType = dt.DocumentTypeID AND dt.LangID = 1 LEFT OUTER JOIN Staffs s ON s.StaffID = ot.PaidStaffID LEFT OUTER JOIN TableNo t ON ot.TableID = t.TableID AND ot.TableID <> 0 Where ot.ShopID = " & curShopID & " AND   dt.ShopID = ot.ShopID AND ot.DocType IN (" & receiptDocType & ") AND dt.ComputerID = 0 AND   ot.TransactionStatusID IN (" & transStatus & ") AND   ot.ReceiptYear <> 0 AND ot.ReceiptMonth <> 0 " _
-                & timeSearchFromCondition & computerCondtion
+                & timeSearchFromCondition & computerSearchFromCondition
         End If
 
         If intYear > 0 Then
@@ -824,9 +822,9 @@ Friend Class POSCompleteMySQL
         ' #12:00:00 AM# is the default Date value. A startDate alone matches that exact SaleDate,
         ' both dates give an inclusive range, and an unset startDate adds no date filter even when
         ' endDate is set.
-        If Not (startDate = #12:00:00 AM#) And endDate = #12:00:00 AM# Then
+        If startDate <> #12:00:00 AM# And endDate = #12:00:00 AM# Then
             selectSQLStatement = selectSQLStatement & " AND ot.SaleDate = " & FormatDateForMySQL(startDate) & " "
-        ElseIf Not (startDate = #12:00:00 AM#) And Not (endDate = #12:00:00 AM#) Then
+        ElseIf startDate <> #12:00:00 AM# And endDate <> #12:00:00 AM# Then
             selectSQLStatement = selectSQLStatement & " AND ot.SaleDate >= " & FormatDateForMySQL(startDate) & _
                         " AND ot.SaleDate <= " & FormatDateForMySQL(endDate) & " "
         End If
@@ -846,7 +844,7 @@ Friend Class POSCompleteMySQL
                                                   ByVal timeCondition As Integer, ByVal computerCondition As Integer, ByVal currentSessionID As Integer, ByVal searchFromComID As Integer) As DataTable
         Dim selectSQLStatement As String
         Dim objList As DataTable
-        Dim timeSearchFromCondition, computerCondtion, fSystemCondition As String
+        Dim timeSearchFromCondition, computerSearchFromCondition, fSystemCondition As String
 
         Select Case timeCondition
             Case 0
@@ -861,11 +859,11 @@ Friend Class POSCompleteMySQL
 
         Select Case computerCondition
             Case 0
-                computerCondtion = " "
+                computerSearchFromCondition = " "
             Case 1
-                computerCondtion = " AND ot.CloseComputerID = " & searchFromComID & " "
+                computerSearchFromCondition = " AND ot.CloseComputerID = " & searchFromComID & " "
             Case Else
-                computerCondtion = ""
+                computerSearchFromCondition = ""
         End Select
 
         If isReceiptByComputerID Then
@@ -879,18 +877,18 @@ Friend Class POSCompleteMySQL
 
             selectSQLStatement = "Select dt.DocumentTypeHeader, s.StaffCode, s.StaffFirstName, s.StaffLastName, t.TableName, ot.* From OrderTransaction ot INNER JOIN DocumentType dt ON " & _
             " ot.DocType = dt.DocumentTypeID AND dt.LangID = 1 LEFT OUTER JOIN Staffs s ON s.StaffID = ot.PaidStaffID LEFT OUTER JOIN TableNo t ON ot.TableID = t.TableID AND ot.TableID <> 0 Where ot.ShopID = " & curShopID & " AND   dt.ShopID = 0 AND ot.DocType IN (" & receiptDocType & ") AND ot.TransactionStatusID IN (" & transStatus & ") AND   ot.ReceiptYear <> 0 AND ot.ReceiptMonth <> 0 AND ot.ReceiptID <> 0 " _
-                 & fSystemCondition & timeSearchFromCondition & computerCondtion
+                 & fSystemCondition & timeSearchFromCondition & computerSearchFromCondition
         Else
             selectSQLStatement = "Select dt.DocumentTypeHeader, s.StaffCode, s.StaffFirstName, s.StaffLastName, t.TableName, ot.* From OrderTransaction ot INNER JOIN DocumentType dt ON " & _
             " ot.DocType = dt.DocumentTypeID AND dt.LangID = 1 LEFT OUTER JOIN Staffs s ON s.StaffID = ot.PaidStaffID LEFT OUTER JOIN TableNo t ON ot.TableID = t.TableID AND ot.TableID <> 0 Where ot.ShopID = " & curShopID & " AND   dt.ShopID = ot.ShopID AND ot.DocType IN (" & receiptDocType & ") AND dt.ComputerID = 0 AND   ot.TransactionStatusID IN (" & transStatus & ") AND   ot.ReceiptYear <> 0 AND ot.ReceiptMonth <> 0 AND ot.ReceiptID <> 0 " _
-                & timeSearchFromCondition & computerCondtion
+                & timeSearchFromCondition & computerSearchFromCondition
         End If
 
         selectSQLStatement = selectSQLStatement & " AND ot.ReferenceNo = '" & ReplaceSuitableStringForSQL(billReferenceNo) & "' "
 
-        If Not (startDate = #12:00:00 AM#) And endDate = #12:00:00 AM# Then
+        If startDate <> #12:00:00 AM# And endDate = #12:00:00 AM# Then
             selectSQLStatement = selectSQLStatement & " AND ot.SaleDate = " & FormatDateForMySQL(startDate) & " "
-        ElseIf Not (startDate = #12:00:00 AM#) And Not (endDate = #12:00:00 AM#) Then
+        ElseIf startDate <> #12:00:00 AM# And endDate <> #12:00:00 AM# Then
             selectSQLStatement = selectSQLStatement & " AND ot.SaleDate >= " & FormatDateForMySQL(startDate) & _
                         " AND ot.SaleDate <= " & FormatDateForMySQL(endDate) & " "
         End If
@@ -950,7 +948,7 @@ Friend Class POSCompleteMySQL
     Public Shared Function TransactionPayment(ByVal dbUtil As CDBUtil, ByVal objCnn As MySql.Data.MySqlClient.MySqlConnection, ByVal transID As Integer, ByVal transComID As Integer, ByVal isFrontTable As Boolean) As DataTable
         Dim selectSQLStatement As String
         Dim objList As DataTable
-        Dim paymentTable, newSQLStatement As String
+        Dim paymentTable As String
 
         If isFrontTable Then
             paymentTable = "PayDetailFront"
@@ -995,9 +993,9 @@ Friend Class POSCompleteMySQL
 
     ' This module will return all Void transaction that can be cloned.
     Public Shared Function ReturnVoidTransactionThatCanBeCloned(ByVal dbUtil As CDBUtil, ByVal objCnn As MySql.Data.MySqlClient.MySqlConnection, ByVal posComID As Integer, ByRef dtListOfVoidTransaction As DataTable) As Integer
-        Dim Loop1, validRows, Loop2, Loop3, Loop4 As Integer
+        Dim Loop1, Loop2 As Integer
         Dim objList As DataTable
-        Dim newSQLStatement, WVoidStatusID, mySQLString, valStr As String
+        Dim newSQLStatement, WVoidStatusID, mySQLString As String
         Dim flagtoExecute As Boolean
         Dim rowVoidTrans() As DataRow
         Dim mySQLBuilder As Text.StringBuilder
@@ -1051,8 +1049,7 @@ Friend Class POSCompleteMySQL
 
             ' Each tuple is written as "(TransactionID, ComputerID), " so the separator must stay
             ' two characters long for the Mid trim above to stay correct.
-            valStr = "(" & dtListOfVoidTransaction.Rows(Loop1)("TransactionID") & ", " & dtListOfVoidTransaction.Rows(Loop1)("ComputerID") & "), "
-            mySQLBuilder.Append(valStr)
+            mySQLBuilder.Append("(" & dtListOfVoidTransaction.Rows(Loop1)("TransactionID") & ", " & dtListOfVoidTransaction.Rows(Loop1)("ComputerID") & "), ")
         Next
 
         ' Get list of void transaction that can NOT be cloned.
@@ -1060,7 +1057,7 @@ Friend Class POSCompleteMySQL
         ' 2. Any transaction that was generated from a Void Transaction and is still incomplete or merged blocks the Void Transaction.
 
         'Get list of transaction Status that is incomplete transaction status (NOT SEND TO KITCHEN)
-        WVoidStatusID = "" & CStr(2) & ", " & ENumTransactionStatus.eMergeOrderFromOtherTransaction
+        WVoidStatusID = CStr(POSTypeClass.ReceiptType.ReceivedChange) & ", " & ENumTransactionStatus.eMergeOrderFromOtherTransaction
         ' Also any transaction still being ordered inside OrderTransactionFront.
         newSQLStatement = "Select v.TransactionID, v.ComputerID, h.TransactionStatusID " & _
         "From VoidTransList" & posComID & " v, HistoryOfCreateTransactionFromVoidTransaction h Where " & _
@@ -1137,25 +1134,25 @@ Friend Class POSCompleteMySQL
     End Function
 
     ''' <summary>
-    ''' dtTransactionFiled is used only to check whether OrderTransaction has the optional columns
+    ''' dtTransactionField is used only to check whether OrderTransaction has the optional columns
     ''' IsNoRoundingPriceForPayment and TransactionExemptVAT. A missing column is selected as
     ''' constant 0, so the result always has the same columns.
     ''' </summary>
-    Public Shared Function GetOrderDetailOfPaidTransaction(ByVal dbUtil As CDBUtil, ByVal objCnn As MySql.Data.MySqlClient.MySqlConnection, ByVal dtTransactionFiled As DataTable, ByVal transID As Integer, ByVal transComID As Integer, ByVal fSystemType As Integer, ByVal isReceiptByComputerID As Boolean, ByVal receiptDocType As String, ByVal langIDForProductName As Integer) As DataTable
+    Public Shared Function GetOrderDetailOfPaidTransaction(ByVal dbUtil As CDBUtil, ByVal objCnn As MySql.Data.MySqlClient.MySqlConnection, ByVal dtTransactionField As DataTable, ByVal transID As Integer, ByVal transComID As Integer, ByVal fSystemType As Integer, ByVal isReceiptByComputerID As Boolean, ByVal receiptDocType As String, ByVal langIDForProductName As Integer) As DataTable
 
         Dim Loop1 As Integer
         Dim objListDiscount As DataTable
         Dim selectSQLStatement, discountStr, mySQLString, fSystemCondition As String
-        Dim fieldForDepositOrder, fieldForTransactionOrder As String
+        Dim fieldForProductName, fieldForTransactionOrder As String
 
         fieldForTransactionOrder = ""
-        If HasFieldInDataTable(dtTransactionFiled, "IsNoRoundingPriceForPayment") Then
+        If HasFieldInDataTable(dtTransactionField, "IsNoRoundingPriceForPayment") Then
             fieldForTransactionOrder = ", ot.IsNoRoundingPriceForPayment "
         Else
             fieldForTransactionOrder = ", 0 as IsNoRoundingPriceForPayment "
         End If
 
-        If HasFieldInDataTable(dtTransactionFiled, "TransactionExemptVAT") Then
+        If HasFieldInDataTable(dtTransactionField, "TransactionExemptVAT") Then
             fieldForTransactionOrder = fieldForTransactionOrder & ", ot.TransactionExemptVAT "
         Else
             fieldForTransactionOrder = fieldForTransactionOrder & ", 0 as TransactionExemptVAT "
@@ -1194,13 +1191,13 @@ Friend Class POSCompleteMySQL
             discountStr = "(" & Mid(discountStr, 1, Len(discountStr) - 2) & ")"
         End If
 
-        fieldForDepositOrder = POSDBSQLFront.POSProductSQL.StringForProductNameInSQLStatement(langIDForProductName)
+        fieldForProductName = POSDBSQLFront.POSProductSQL.StringForProductNameInSQLStatement(langIDForProductName)
 
 
         ' The first two parts need an OrderDiscountDetail row for every line. When the transaction
         ' has no such rows, only these parts run and the result is empty. UNION drops rows that
         ' are fully identical. Every part must keep the same number and order of columns.
-        selectSQLStatement = "Select od.TransactionID, od.OrderDetailID, od.ComputerID, od.ProductID, p.ProductCode, " & fieldForDepositOrder & " as ProductName, od.Amount,  " & _
+        selectSQLStatement = "Select od.TransactionID, od.OrderDetailID, od.ComputerID, od.ProductID, p.ProductCode, " & fieldForProductName & " as ProductName, od.Amount,  " & _
         " od.Price as PricePerUnit, od.RetailPrice, odd.SalePrice, odd.TotalPrice, " & _
         "  odd.TotalRetailPrice, od.OrderStatusID, od.ProductSetType,  " & _
         " dt.DocumentTypeHeader, ReceiptYear, ReceiptMonth, ReceiptID, od.VATType,  " & _
@@ -1232,7 +1229,7 @@ Friend Class POSCompleteMySQL
         ' TotalRetailPrice 100.
         If discountStr <> "" Then
             selectSQLStatement = selectSQLStatement & " UNION " & _
-            "Select od.TransactionID, od.OrderDetailID, od.ComputerID, p.ProductID, p.ProductCode, " & fieldForDepositOrder & " as ProductName, od.Amount,  " & _
+            "Select od.TransactionID, od.OrderDetailID, od.ComputerID, p.ProductID, p.ProductCode, " & fieldForProductName & " as ProductName, od.Amount,  " & _
         " od.Price as PricePerUnit, od.RetailPrice, 0, (od.Price * od.Amount), " & _
     "  (od.RetailPrice * od.Amount), od.OrderStatusID, od.ProductSetType,  " & _
      " dt.DocumentTypeHeader, ReceiptYear, ReceiptMonth, ReceiptID, od.VATType,  " & _
@@ -1263,9 +1260,7 @@ Friend Class POSCompleteMySQL
         ' columns such as ReceiptYear and OrderDetailID.
         selectSQLStatement = selectSQLStatement & " Order by ReceiptYear, ReceiptMonth, ReceiptID, OrderDetailID "
 
-        objListDiscount = dbUtil.List(selectSQLStatement, objCnn)
-
-        Return objListDiscount
+        Return dbUtil.List(selectSQLStatement, objCnn)
 
     End Function
 
@@ -1488,7 +1483,6 @@ Friend Class POSCompleteMySQL
     Public Shared Function UpdateProcessStatusInOrderProcessDetail(ByVal dbUtil As CDBUtil, ByVal objCnn As MySql.Data.MySqlClient.MySqlConnection, ByVal objTrans As MySql.Data.MySqlClient.MySqlTransaction, ByVal transID As Integer, ByVal transComID As Integer, ByVal processStatus As Integer, _
         ByVal updateStaffID As Integer, ByVal updateDateTime As String) As Integer
         Dim WSQLCommand As String
-        Dim validRows As Integer
 
         WSQLCommand = "Update OrderProcessDetailFront " & _
                       "Set ProcessStatus = " & processStatus & _
@@ -1712,7 +1706,7 @@ Friend Class POSCompleteMySQL
     Public Shared Function MemberPromotionPackage_VoidUsePackage(ByVal dbUtil As CDBUtil, ByVal objCnn As MySql.Data.MySqlClient.MySqlConnection, ByVal objTrans As MySql.Data.MySqlClient.MySqlTransaction, ByVal transID As Integer, ByVal comID As Integer, ByVal updateShopID As Integer, ByVal updateDate As String, ByRef promoPackageID() As String) As Integer
         Dim selectSQLStatement As String
         Dim objList As DataTable
-        Dim Loop1, validRows As Integer
+        Dim Loop1 As Integer
         Dim promoPackageList As String = ""
         ReDim promoPackageID(0)
 

@@ -44,7 +44,6 @@ Partial Class frmDisplayCompleteTransactionDetail
 
         txtReceiptNumber.Text = selReceiptNo
 
-        Dim strProductName As String
         Dim strAmount As String
         Dim strPricePerUnit As String
 
