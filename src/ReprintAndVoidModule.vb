@@ -226,7 +226,7 @@ Module ReprintAndVoidModule
             Return False
         End If
 
-        Dim setNormalNotAutoSendTransactionToKitchen As Integer
+        Dim fromDepositNewStatus As Integer
 
         'Ask to set normal if Auto send to kitchen is automatic
         If POSShopProperty("IsStockAtRealTime") > 0 Then
@@ -252,12 +252,12 @@ Module ReprintAndVoidModule
             ' below means no deposit link. The value is passed as the status to the deposit calls
             ' at 684 and 690.
             If POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.ConfirmDialog(POSLanguageFunction.GetLanguageText(22, 10, "รายการที่ต้องการยกเลิก เป็นรายการที่มาจากการมัดจำ ต้องการให้ยกเลิกการมัดจำนี้ด้วยเลยหรือไม่ ซึ่งถ้ายกเลิกการมัดจำด้วยจะไม่สามารถนำการมัดจำนี้มาทำรายการใหม่"), POSLanguageFunction.GetLanguageText(22, 6, "ยกเลิกบิล")) = Windows.Forms.DialogResult.Yes Then
-                setNormalNotAutoSendTransactionToKitchen = 4
+                fromDepositNewStatus = 4
             Else
-                setNormalNotAutoSendTransactionToKitchen = 1
+                fromDepositNewStatus = 1
             End If
         Else
-            setNormalNotAutoSendTransactionToKitchen = -1
+            fromDepositNewStatus = -1
         End If
 
         Dim isBankAccount As Boolean
@@ -268,20 +268,20 @@ Module ReprintAndVoidModule
         Dim resultPromotionPackageData() As String = New String() {}
         Dim dtPaymentDetail As DataTable = POSCompleteMySQL.ListPaymentFromTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID)
         Dim hasPaymentByRedeemPay As Boolean = False
-        Dim cacEDCPayType As Boolean = False
+        Dim hasCACRedeemPayment As Boolean = False
         Dim hasEDCPayment As Boolean = False
         Dim hasPTTLoyaltyCardPayment As Boolean
-        Dim dateTimeSOne As Date 'Transaction Date
-        Dim dateTimeSTwo As Date 'Server Date
+        Dim transactionDate As Date 'Transaction Date
+        Dim serverDateTime As Date 'Server Date
 
         Dim newDepositStatus As Integer
 
-        Dim taelPayDetailID As Integer = -1
-        Dim taelSavePointDetailBuyID() As Integer = New Integer() {}
+        Dim edcPaymentRowIndex As Integer = -1
+        Dim taelPaymentEDCTypeList() As Integer = New Integer() {}
         'prepare data for void payment
         Dim paymentTypeFunctionIDList() As Integer = {}
         Dim typeFunctionFound As Boolean
-        Dim smartCardTypeHasAllowVoidPayment As Integer
+        Dim voidFromEDCPayTypeID As Integer
         Dim thirdPartyTruePointNoList() As String = New String() {}
 
         For count As Integer = 0 To dtPaymentDetail.Rows.Count - 1
@@ -310,7 +310,7 @@ Module ReprintAndVoidModule
                     hasPaymentByRedeemPay = True
                 Case 1102, 1101 ' DOLLAR, BAHT TO POINT/TAEL
                     If POSCompleteMySQL.IsPaymentVoidFromEDC(clsVariable.POSDBUtil, clsVariable.POSConn, CInt(dtPaymentDetail.Rows(count).Item("PayTypeID"))) = 1 Then
-                        taelPayDetailID = count
+                        edcPaymentRowIndex = count
                         hasEDCPayment = True
                     End If
                 Case Else
@@ -318,21 +318,21 @@ Module ReprintAndVoidModule
             End Select
 
             If dtPaymentDetail.Rows(count).Item("PayTypeID") = cacRedeemPayType Then
-                cacEDCPayType = True
+                hasCACRedeemPayment = True
             End If
 
             If dtPaymentDetail.Rows(count).Item("IsFromEDC") <> 0 Then
                 ' A SmartCardType of 0 falls back to the PayTypeID when asking whether this
                 ' payment is voided through the EDC.
                 If dtPaymentDetail.Rows(count).Item("SmartCardType") = 0 Then
-                    smartCardTypeHasAllowVoidPayment = CInt(dtPaymentDetail.Rows(count).Item("PayTypeID"))
+                    voidFromEDCPayTypeID = CInt(dtPaymentDetail.Rows(count).Item("PayTypeID"))
                 Else
-                    smartCardTypeHasAllowVoidPayment = CInt(dtPaymentDetail.Rows(count).Item("SmartCardType"))
+                    voidFromEDCPayTypeID = CInt(dtPaymentDetail.Rows(count).Item("SmartCardType"))
                 End If
 
-                If POSCompleteMySQL.IsPaymentVoidFromEDC(clsVariable.POSDBUtil, clsVariable.POSConn, smartCardTypeHasAllowVoidPayment) = 1 Then
+                If POSCompleteMySQL.IsPaymentVoidFromEDC(clsVariable.POSDBUtil, clsVariable.POSConn, voidFromEDCPayTypeID) = 1 Then
                     ' The last matching row wins, and only that one payment row is voided at 422.
-                    taelPayDetailID = count
+                    edcPaymentRowIndex = count
                     ' Only IsFromEDC 11, 13 and 14 (and PayTypeID 1101 or 1102 above) set
                     ' hasEDCPayment and route to the co-brand void at 430. Other matches use the
                     ' SynEDC void.
@@ -348,8 +348,8 @@ Module ReprintAndVoidModule
                 ' VoidPaymentFromOtherEDCType call per payment row.
                 Select Case dtPaymentDetail.Rows(count).Item("IsFromEDC")
                     Case 110, 50, 15 'Taew Payment
-                        ReDim Preserve taelSavePointDetailBuyID(taelSavePointDetailBuyID.Length)
-                        taelSavePointDetailBuyID(taelSavePointDetailBuyID.Length - 1) = CInt(dtPaymentDetail.Rows(count).Item("IsFromEDC"))
+                        ReDim Preserve taelPaymentEDCTypeList(taelPaymentEDCTypeList.Length)
+                        taelPaymentEDCTypeList(taelPaymentEDCTypeList.Length - 1) = CInt(dtPaymentDetail.Rows(count).Item("IsFromEDC"))
                 End Select
 
             End If
@@ -432,11 +432,11 @@ Module ReprintAndVoidModule
             isBankAccount = False   'Nothing To Reversal Adjust Amount
         End If
 
-        ' dateTimeSOne is POSCurrentDate and dates the stock documents. dateTimeSTwo is server
+        ' transactionDate is POSCurrentDate and dates the stock documents. serverDateTime is server
         ' time and stamps every void write.
-        dateTimeSOne = POSCurrentDate
-        dateTimeSTwo = POSDBSQLFront.POSUtilSQL.GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn)
-        Dim dateTimeSTwoFormat As String = FormatDateTimeForMySQL(dateTimeSTwo)
+        transactionDate = POSCurrentDate
+        serverDateTime = POSDBSQLFront.POSUtilSQL.GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn)
+        Dim serverDateTimeFormat As String = FormatDateTimeForMySQL(serverDateTime)
 
         Dim moveDataTransactionToTempData As CreateSaleStockType
         Dim newTransactionStatus As Integer
@@ -450,7 +450,7 @@ Module ReprintAndVoidModule
                     Select Case voidReceiptType
                         Case PaymentBy.TotalOneReceiptID
                             TransferTransAndGenSaleDoc.POSTransferTransactionAndGenerateSaleDocument.PrepareDataForCreateSaleDocumentForOneTransactionForDocument(clsVariable.POSDBUtil, clsVariable.POSConn, POSProgramPropertyList, _
-                                                                                                                                                                  transID, transComID, "OrderTransaction", "OrderDetail", POSComputerID, dateTimeSOne, True, isPrepareDataSuccess)
+                                                                                                                                                                  transID, transComID, "OrderTransaction", "OrderDetail", POSComputerID, transactionDate, True, isPrepareDataSuccess)
                         Case PaymentBy.ItemID   'Void other receipt record
                             'Nop Yet Right Now
                     End Select
@@ -495,17 +495,17 @@ Module ReprintAndVoidModule
 
         ' These card, EDC and loyalty reversals run before the transaction at 596 opens, so a
         ' rollback there does not undo them. The Catch below reverses only the loyalty-point void.
-        ' taelPayDetailID is the last payment row that matched an EDC void type. hasEDCPayment
+        ' edcPaymentRowIndex is the last payment row that matched an EDC void type. hasEDCPayment
         ' picks the co-brand void over the SynEDC void.
-        If taelPayDetailID <> -1 Then
+        If edcPaymentRowIndex <> -1 Then
             If Not hasEDCPayment Then
                 Dim tmpEDCPayment As New SynEDC_PaymentModule.SynEDC_Payment(hMainWnd, clsVariable.POSDBUtil, clsVariable.POSConn, _
-                                                                             transID, transComID, transShopID, CInt(dtPaymentDetail.Rows(taelPayDetailID).Item("SmartCardType")), CInt(dtPaymentDetail.Rows(taelPayDetailID).Item("IsFromEDC")), POSProfileXMLFile)
+                                                                             transID, transComID, transShopID, CInt(dtPaymentDetail.Rows(edcPaymentRowIndex).Item("SmartCardType")), CInt(dtPaymentDetail.Rows(edcPaymentRowIndex).Item("IsFromEDC")), POSProfileXMLFile)
                 If tmpEDCPayment.SynEDC_VoidPaymentCommand_V2(transID, transComID, transShopID, receiptNo) = False Then
                     Return False
                 End If
             Else
-                If Not POSPTTProperty.PTTLoyalty_VoidCreditCardUsingEDCCoBrand(hMainWnd, transID, transComID, CInt(dtPaymentDetail.Rows(taelPayDetailID).Item("IsFromEDC"))) Then
+                If Not POSPTTProperty.PTTLoyalty_VoidCreditCardUsingEDCCoBrand(hMainWnd, transID, transComID, CInt(dtPaymentDetail.Rows(edcPaymentRowIndex).Item("IsFromEDC"))) Then
                     Return False
                 End If
             End If
@@ -533,12 +533,12 @@ Module ReprintAndVoidModule
             End If
         End If
 
-        If taelSavePointDetailBuyID.Length > 0 Then
+        If taelPaymentEDCTypeList.Length > 0 Then
             Dim tmpPaymentModule As New POSPaymentModule.POSPayment(clsVariable.POSDBUtil, clsVariable.POSConn, False)
-            For voidTaelCount As Integer = 0 To taelSavePointDetailBuyID.Length() - 1
+            For voidTaelCount As Integer = 0 To taelPaymentEDCTypeList.Length() - 1
 
                 Dim tmpErrMsg As String = ""
-                If Not tmpPaymentModule.VoidPaymentFromOtherEDCType(transID, transComID, taelSavePointDetailBuyID(voidTaelCount), tmpErrMsg) Then
+                If Not tmpPaymentModule.VoidPaymentFromOtherEDCType(transID, transComID, taelPaymentEDCTypeList(voidTaelCount), tmpErrMsg) Then
                     If tmpErrMsg <> "" Then
                         POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(tmpErrMsg, POSLanguageFunction.GetLanguageText(22, 1, "ไม่อนุญาตให้แก้ใขบิล"), MessageBoxIcon.Exclamation)
                     End If
@@ -571,7 +571,7 @@ Module ReprintAndVoidModule
             'nop
         End Try
 
-        If cacEDCPayType Then
+        If hasCACRedeemPayment Then
             Dim tmpErrMsg As String = ""
             If Not POSCAsianFeature.POSCACFeature.VoidCACRedeemPayment(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, tmpErrMsg) Then
                 tmpErrMsg = "Void payment by redeem point : " & vbLf & tmpErrMsg
@@ -620,7 +620,7 @@ Module ReprintAndVoidModule
                                                                                             transID, transComID) Then
                     Dim cashInModule As New POSCashInOutModule.POSCashInOutModule(clsVariable.POSDBUtil, clsVariable.POSConn)
                     Dim tmpErrMsg As String = ""
-                    If Not cashInModule.VoidCashInCashOutDataFromTransaction(transID, transComID, authorizeVoidBill.AuthorizeStaffID, dateTimeSTwoFormat, _
+                    If Not cashInModule.VoidCashInCashOutDataFromTransaction(transID, transComID, authorizeVoidBill.AuthorizeStaffID, serverDateTimeFormat, _
                                                                        authorizeVoidBill.AllReasonText, tmpErrMsg) Then
                         POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(tmpErrMsg, POSLanguageFunction.GetLanguageText(22, 1, "ไม่อนุญาตให้แก้ใขบิล"), MessageBoxIcon.Exclamation)
                         tmpErrMsg = "Error When Void Cash In Transaction : " & tmpErrMsg
@@ -676,11 +676,11 @@ Module ReprintAndVoidModule
         'Void ready to execute
 
         Dim createdTransactionNo As String = ""
-        Dim openSessionConnection As MySql.Data.MySqlClient.MySqlTransaction
+        Dim objTrans As MySql.Data.MySqlClient.MySqlTransaction
         ' Every database write from here to Commit is in this one Serializable transaction, so any
         ' exception rolls all of them back together. The only early exit inside it is the prepaid
         ' failure at 766, which rolls back before it returns.
-        openSessionConnection = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
+        objTrans = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
         Try
             ' The No path writes the void stock document, sets status 8 or 13 and uses deposit
             ' status 4. The Yes path sets status 5 or 12 and uses deposit status 3.
@@ -690,28 +690,28 @@ Module ReprintAndVoidModule
                     Case CreateSaleStockType.CreateSaleDocumentForOneTransaction
                         Select Case voidReceiptType
                             Case PaymentBy.TotalOneReceiptID
-                                TransferTransAndGenSaleDoc.POSTransferTransactionAndGenerateSaleDocument.CreateSaleStockMaterialForDocument(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, CInt(POSMainProperty("HeadOrBranch")), _
-                                                                                                                                          "OrderTransaction", POSDocType.VoidBill, authorizeVoidBill.AuthorizeStaffID, POSComputerID, True, dateTimeSTwoFormat)
+                                TransferTransAndGenSaleDoc.POSTransferTransactionAndGenerateSaleDocument.CreateSaleStockMaterialForDocument(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, CInt(POSMainProperty("HeadOrBranch")), _
+                                                                                                                                          "OrderTransaction", POSDocType.VoidBill, authorizeVoidBill.AuthorizeStaffID, POSComputerID, True, serverDateTimeFormat)
                                 newTransactionStatus = 8
                             Case PaymentBy.ItemID   'Void other receipt record
-                                Dim dtOtherReceiptDetail As DataTable = POSTransferTransactionAndGenerateSaleDocument.GetOtherReceiptTransactionDetail(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, transID, transComID)
-                                Dim printPaymentID As Integer = POSTransferTransactionAndGenerateSaleDocument.GetVoidDocumentTypeFromPaymentType(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, transID, transComID)
-                                POSTransferTransactionAndGenerateSaleDocument.CreateAmountAndPriceMaterialDocDetailFromVoid(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, CInt(POSMainProperty("HeadOrBranch")), _
-                                                                                                                            transID, transComID, transShopID, CInt(dtTransDetail.Rows(0).Item("StockInvID")), "OrderTransaction", "OrderDetail", CInt(dtTransDetail.Rows(0).Item("DocType")), printPaymentID, dateTimeSOne, authorizeVoidBill.AuthorizeStaffID, POSComputerID, "", "", dateTimeSTwoFormat)
+                                Dim dtOtherReceiptDetail As DataTable = POSTransferTransactionAndGenerateSaleDocument.GetOtherReceiptTransactionDetail(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID)
+                                Dim printPaymentID As Integer = POSTransferTransactionAndGenerateSaleDocument.GetVoidDocumentTypeFromPaymentType(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID)
+                                POSTransferTransactionAndGenerateSaleDocument.CreateAmountAndPriceMaterialDocDetailFromVoid(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, CInt(POSMainProperty("HeadOrBranch")), _
+                                                                                                                            transID, transComID, transShopID, CInt(dtTransDetail.Rows(0).Item("StockInvID")), "OrderTransaction", "OrderDetail", CInt(dtTransDetail.Rows(0).Item("DocType")), printPaymentID, transactionDate, authorizeVoidBill.AuthorizeStaffID, POSComputerID, "", "", serverDateTimeFormat)
                                 newTransactionStatus = 13
                         End Select
                     Case CreateSaleStockType.CreateSaleDocumentForOneTransactionForSaleDocument   'void product when pay sale document go to sale table but don't update stock amount Add Later
                         Select Case voidReceiptType
                             Case PaymentBy.TotalOneReceiptID
-                                POSTransferTransactionAndGenerateSaleDocument.CreateVoidStockDocumentNormalReceiptForSaleDocument(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+                                POSTransferTransactionAndGenerateSaleDocument.CreateVoidStockDocumentNormalReceiptForSaleDocument(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                                                                                                   CInt(POSMainProperty("HeadOrBranch")), transID, transComID, _
-                                                                                                                                  "OrderTransaction", authorizeVoidBill.AuthorizeStaffID, POSComputerID, dateTimeSTwoFormat)
+                                                                                                                                  "OrderTransaction", authorizeVoidBill.AuthorizeStaffID, POSComputerID, serverDateTimeFormat)
                                 newTransactionStatus = 8
                             Case PaymentBy.ItemID   'Void other receipt record
-                                POSTransferTransactionAndGenerateSaleDocument.CreateVoidAmountAndPriceForStockDocumentOtherReceiptForSaleDocument(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+                                POSTransferTransactionAndGenerateSaleDocument.CreateVoidAmountAndPriceForStockDocumentOtherReceiptForSaleDocument(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                                                                                                                    CInt(POSMainProperty("HeadOrBranch")), transID, transComID, _
-                                                                                                                                                   dateTimeSOne, authorizeVoidBill.AuthorizeStaffID, POSComputerID, _
-                                                                                                                                                   dateTimeSTwoFormat)
+                                                                                                                                                   transactionDate, authorizeVoidBill.AuthorizeStaffID, POSComputerID, _
+                                                                                                                                                   serverDateTimeFormat)
                                 newTransactionStatus = 13
                         End Select
                     Case Else   'void product only and not send it to sale stock
@@ -723,7 +723,7 @@ Module ReprintAndVoidModule
                         End Select
                 End Select
                 POSCompleteMySQL.VoidWholeNotProduceTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, _
-                openSessionConnection, transID, transComID, newTransactionStatus, authorizeVoidBill.AuthorizeStaffID, dateTimeSTwoFormat, authorizeVoidBill.AllReasonText)
+                objTrans, transID, transComID, newTransactionStatus, authorizeVoidBill.AuthorizeStaffID, serverDateTimeFormat, authorizeVoidBill.AllReasonText)
                 newDepositStatus = 4
             Else 'Finished Cooking Order Need Some Authorize To Void It
                 Select Case voidReceiptType
@@ -733,7 +733,7 @@ Module ReprintAndVoidModule
                         newTransactionStatus = 12
                 End Select
                 POSCompleteMySQL.VoidWholeAlreadyProduceTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, _
-                openSessionConnection, transID, transComID, newTransactionStatus, authorizeVoidBill.AuthorizeStaffID, dateTimeSTwoFormat, authorizeVoidBill.AllReasonText)
+                objTrans, transID, transComID, newTransactionStatus, authorizeVoidBill.AuthorizeStaffID, serverDateTimeFormat, authorizeVoidBill.AllReasonText)
                 newDepositStatus = 3
             End If
 
@@ -741,56 +741,56 @@ Module ReprintAndVoidModule
             If foundProductSet Then
                 ' Package rights are reset only if the user agrees. The package update date uses
                 ' the PackageID and ProductLevelID of the first row only.
-                Dim dtPTTPackageProductDetail As DataTable = POSCompleteMySQL.GetOrderInPackage(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, transID, transComID)
+                Dim dtPTTPackageProductDetail As DataTable = POSCompleteMySQL.GetOrderInPackage(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID)
                 If dtPTTPackageProductDetail.Rows.Count > 0 Then
                     'Ask Will You Reset
                     confirmDialogResult = POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.ConfirmDialog(POSLanguageFunction.GetLanguageText(22, 11, "รายการที่ต้องการยกเลิกมีสินค้าบริการจาก Package ต้องการคืนสิทธิ์ในการใช้บริการจาก Package หรือไม่"), POSLanguageFunction.GetLanguageText(22, 12, "คืนสิทธิ์การใช้สินค้าใน Pacakge"))
                     If confirmDialogResult = DialogResult.Yes Then
                         For myCount As Integer = 0 To dtPTTPackageProductDetail.Rows.Count - 1
-                            POSCompleteMySQL.ReSetStatusOfProductInPackageHistory(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, transID, transComID, CInt(dtPTTPackageProductDetail.Rows(myCount).Item("OrderDetailID")))
+                            POSCompleteMySQL.ReSetStatusOfProductInPackageHistory(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID, CInt(dtPTTPackageProductDetail.Rows(myCount).Item("OrderDetailID")))
                         Next
-                        POSCompleteMySQL.SetPackageUpdateDate(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, CInt(dtPTTPackageProductDetail.Rows(0).Item("PackageID")), CInt(dtPTTPackageProductDetail.Rows(0).Item("ProductLevelID")), False, dateTimeSTwoFormat)
+                        POSCompleteMySQL.SetPackageUpdateDate(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, CInt(dtPTTPackageProductDetail.Rows(0).Item("PackageID")), CInt(dtPTTPackageProductDetail.Rows(0).Item("ProductLevelID")), False, serverDateTimeFormat)
                     End If
                 End If
             End If
 
             If foundProductHasPrepaidCardMember Then    'Not Product Set But This Transaction Has Cook From Membership
-                POSCompleteMySQL.VoidProductPackage(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, transID, transComID, dateTimeSTwoFormat)
+                POSCompleteMySQL.VoidProductPackage(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID, serverDateTimeFormat)
 
             End If
 
             'Move Voucher Or Coupon Back To System
-            POSCompleteMySQL.VoidVoucherAndCouponUseByThisTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, transID, transComID, dateTimeSTwoFormat)
+            POSCompleteMySQL.VoidVoucherAndCouponUseByThisTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID, serverDateTimeFormat)
             'Set Credit Money To Delete For This Transaction
 
             If hasPayByCreditMoney Then
-                POSCompleteMySQL.VoidAllPayByCreditMoneyFromTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, transID, transComID, authorizeVoidBill.AuthorizeStaffID, dateTimeSTwoFormat, authorizeVoidBill.AllReasonText)
+                POSCompleteMySQL.VoidAllPayByCreditMoneyFromTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID, authorizeVoidBill.AuthorizeStaffID, serverDateTimeFormat, authorizeVoidBill.AllReasonText)
             End If
 
             ' Void reasons use code 22, the same code as VoidCreditMoneyBill.
             If authorizeVoidBill.ReasonID.Length > 0 Then
-                POSDBSQLFront.POSManageTransactionHistory.InsertReasonOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, transID, transComID, authorizeVoidBill.AuthorizeStaffID, authorizeVoidBill.ReasonID, 22, dateTimeSTwo)
+                POSDBSQLFront.POSManageTransactionHistory.InsertReasonOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID, authorizeVoidBill.AuthorizeStaffID, authorizeVoidBill.ReasonID, 22, serverDateTime)
             End If
 
             If isBankAccount Then
                 'Is the Bank Account and transaction's session not equal to current session and transaction's  not equal to current POS Computer
-                POSCompleteMySQL.InsertAdjustAmountForAccountInSessionForVoidTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, transID, transComID, POSCurrentSessionID, POSComputerID, sessionID, toCloseComputerID, _
-                reversalAdjustAmount, dateTimeSTwoFormat)
+                POSCompleteMySQL.InsertAdjustAmountForAccountInSessionForVoidTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID, POSCurrentSessionID, POSComputerID, sessionID, toCloseComputerID, _
+                reversalAdjustAmount, serverDateTimeFormat)
             End If
-            If setNormalNotAutoSendTransactionToKitchen <> -1 Then 'Set Normal To Kitchen Not Auto Send Product
-                Select Case setNormalNotAutoSendTransactionToKitchen
+            If fromDepositNewStatus <> -1 Then 'Set Normal To Kitchen Not Auto Send Product
+                Select Case fromDepositNewStatus
                     Case 4
-                        POSCompleteMySQL.VoidDepositTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+                        POSCompleteMySQL.VoidDepositTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                                 CInt(dtTransDetail.Rows(0).Item("FromDepositTransactionID")), _
                                                                 CInt(dtTransDetail.Rows(0).Item("FromDepositComputerID")), _
-                                                                setNormalNotAutoSendTransactionToKitchen, authorizeVoidBill.AuthorizeStaffID, _
-                                                                dateTimeSTwoFormat)
+                                                                fromDepositNewStatus, authorizeVoidBill.AuthorizeStaffID, _
+                                                                serverDateTimeFormat)
                     Case 1
-                        POSCompleteMySQL.ResetDepositTransactionStatus(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+                        POSCompleteMySQL.ResetDepositTransactionStatus(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                                 CInt(dtTransDetail.Rows(0).Item("FromDepositTransactionID")), _
                                                                 CInt(dtTransDetail.Rows(0).Item("FromDepositComputerID")), _
-                                                                setNormalNotAutoSendTransactionToKitchen, authorizeVoidBill.AuthorizeStaffID, _
-                                                                dateTimeSTwoFormat)
+                                                                fromDepositNewStatus, authorizeVoidBill.AuthorizeStaffID, _
+                                                                serverDateTimeFormat)
                 End Select
             End If
 
@@ -798,11 +798,11 @@ Module ReprintAndVoidModule
             If dtTransDetail.Rows(0).Item("SaleMode") = 4 Then
                 ' A sale mode 4 bill's own deposit row is set to 4. This is the value
                 ' VoidDepositTransaction writes at 1078 and treats as already voided at 1017.
-                POSCompleteMySQL.VoidDepositTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+                POSCompleteMySQL.VoidDepositTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                         CInt(dtTransDetail.Rows(0).Item("TransactionID")), _
                                                         CInt(dtTransDetail.Rows(0).Item("ComputerID")), _
                                                         4, authorizeVoidBill.AuthorizeStaffID, _
-                                                        dateTimeSTwoFormat)
+                                                        serverDateTimeFormat)
             End If
 
             'Update Transaction Is From Other Saletransaction
@@ -812,7 +812,7 @@ Module ReprintAndVoidModule
                 Dim oldOldStatusID As Integer = 5
                 ' A bill made from another transaction has its void history updated with status 5.
                 POSDBSQLFront.POSManageTransactionHistory.UpdateTransactionStatusFromVoidHistory( _
-                                                        clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, transID, transComID, oldOldStatusID)
+                                                        clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID, oldOldStatusID)
             End If
 
             ' With checker system 2 or 3, option 2 marks process rows 98 and any other option
@@ -826,9 +826,9 @@ Module ReprintAndVoidModule
                     Else
                         checkerNewStatus = 99
                     End If
-                    POSCompleteMySQL.UpdateProcessStatusInOrderProcessDetail(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+                    POSCompleteMySQL.UpdateProcessStatusInOrderProcessDetail(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                                              transID, transComID, checkerNewStatus, authorizeVoidBill.AuthorizeStaffID, _
-                                                                             dateTimeSTwoFormat)
+                                                                             serverDateTimeFormat)
                 Case 3
                     If POSShopProperty("VoidBillProduceProductOption") = 2 Then
                         checkerNewStatus = 98
@@ -837,21 +837,21 @@ Module ReprintAndVoidModule
                     End If
                     POSOrderProcessSQL.POSOrderProcessSQL.KDS_VoidOrderProcessDetailForVoidTransaction(clsVariable.POSDBUtil, _
                                                                                                        clsVariable.POSConn, _
-                                                                                                       openSessionConnection, _
+                                                                                                       objTrans, _
                                                                              transID, transComID, checkerNewStatus, authorizeVoidBill.AuthorizeStaffID, _
-                                                                             dateTimeSTwoFormat, createdTransactionNo)
+                                                                             serverDateTimeFormat, createdTransactionNo)
             End Select
 
             If hasPaymentByRedeemPay Then
-                POSRedeemPoint.POSRewardAndRedeemPoint.VoidPaymentByRedeem(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+                POSRedeemPoint.POSRewardAndRedeemPoint.VoidPaymentByRedeem(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                                       transID, transComID, _
-                                                                      authorizeVoidBill.AuthorizeStaffID, POSCurrentDate, dateTimeSTwoFormat, POSComputerID)
+                                                                      authorizeVoidBill.AuthorizeStaffID, POSCurrentDate, serverDateTimeFormat, POSComputerID)
             End If
             If POSDiscountFromRedeemPoint And dtTransDetail.Rows(0).Item("MemberDiscountID") <> 0 Then
                 Dim foundDiscountFromRedeemPoint As Boolean = False
-                POSRedeemPoint.POSRewardAndRedeemPoint.VoidDiscountFromRedeem(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+                POSRedeemPoint.POSRewardAndRedeemPoint.VoidDiscountFromRedeem(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                                       transID, transComID, _
-                                                                      authorizeVoidBill.AuthorizeStaffID, POSCurrentDate, dateTimeSTwoFormat, POSComputerID, foundDiscountFromRedeemPoint)
+                                                                      authorizeVoidBill.AuthorizeStaffID, POSCurrentDate, serverDateTimeFormat, POSComputerID, foundDiscountFromRedeemPoint)
                 If foundDiscountFromRedeemPoint Then
                     ' From here on hasPaymentByRedeemPay also means "run
                     ' ProcessAfterVoidTrasaction after the commit". So a discount from redeem
@@ -860,28 +860,28 @@ Module ReprintAndVoidModule
                 End If
             End If
             If POSHasRewardPoint And (dtTransDetail.Rows(0).Item("MemberDiscountID") <> 0 Or POSHasOfflineMemberForReward) Then
-                POSRedeemPoint.POSRewardAndRedeemPoint.InsertVoidTransactionRewardPoint(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
-                                                                       transID, transComID, authorizeVoidBill.AuthorizeStaffID, POSCurrentDate, dateTimeSTwoFormat, _
+                POSRedeemPoint.POSRewardAndRedeemPoint.InsertVoidTransactionRewardPoint(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
+                                                                       transID, transComID, authorizeVoidBill.AuthorizeStaffID, POSCurrentDate, serverDateTimeFormat, _
                                                                        POSComputerID, errMsg)
                 hasPaymentByRedeemPay = True
             End If
             If POSHasPrepaidCardFeature And isTopup Then
                 'Check Prepaid Card Mebmer Buy Something Because It Get Point And Rank
                 'Reverse Point And Rank
-                If Not POSRedeemPoint.POSRewardAndRedeemPoint.Prepaid_VoidTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+                If Not POSRedeemPoint.POSRewardAndRedeemPoint.Prepaid_VoidTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                                       transID, transComID, _
-                                                                      authorizeVoidBill.AuthorizeStaffID, POSCurrentDate, dateTimeSTwoFormat, POSComputerID, prepaidErrMsg) Then
+                                                                      authorizeVoidBill.AuthorizeStaffID, POSCurrentDate, serverDateTimeFormat, POSComputerID, prepaidErrMsg) Then
                     ' A prepaid failure rolls back every write above, reverses the loyalty-point
                     ' void as the Catch below does, and returns without showing prepaidErrMsg.
-                    openSessionConnection.Rollback()
+                    objTrans.Rollback()
                     If hasPTTLoyaltyCardPayment Then POSPTTProperty.PTTLoyalty_ReversalVoidLoyaltyPointTransaction(transID, transComID, True, prepaidErrMsg)
                     Return False   'Error For Improve Prepaid
                 End If
             End If
             'Send Data To Member Promotion Package
             If dtTransDetail.Rows(0).Item("MemberDiscountID") <> 0 And POSMemberPromotionPackageFeature <> MemberPromotionPackageType.None Then
-                POSCompleteMySQL.MemberPromotionPackage_VoidUsePackage(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
-                                                                       transID, transComID, POSShopID, dateTimeSTwoFormat, resultPromotionPackageData)
+                POSCompleteMySQL.MemberPromotionPackage_VoidUsePackage(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
+                                                                       transID, transComID, POSShopID, serverDateTimeFormat, resultPromotionPackageData)
             End If
 
             ' Only the first KDS sale-mode row that matches the bill's sale mode is checked. The
@@ -893,9 +893,9 @@ Module ReprintAndVoidModule
                     For saleModeCount As Integer = 0 To POSKDSSaleModeProperty.Rows.Count - 1
                         If dtTransDetail.Rows(0).Item("SaleMode") = POSKDSSaleModeProperty.Rows(saleModeCount).Item("SaleMode") Then
                             If POSKDSSaleModeProperty.Rows(saleModeCount).Item("InsertDataToKDSTransactionAfterPaid") = 1 Then
-                                POSCompleteMySQL.KDS_CancelKDSTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+                                POSCompleteMySQL.KDS_CancelKDSTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                                                                        transID, transComID, _
-                                                                                             authorizeVoidBill.AuthorizeStaffID, dateTimeSTwoFormat)
+                                                                                             authorizeVoidBill.AuthorizeStaffID, serverDateTimeFormat)
                             End If
                             Exit For
                         End If
@@ -904,32 +904,32 @@ Module ReprintAndVoidModule
             End Select
 
             If hasPTTLoyaltyCardPayment Then
-                POSCompleteMySQL.UpdateVSmartTransactionStatus(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+                POSCompleteMySQL.UpdateVSmartTransactionStatus(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                 transID, transComID, 5)
             End If
 
             If POS2ReceiptAccountType = 4 Then
-                POSCompleteMySQL.ResetAlreadySyncInPickTransactionDetail(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, transID, transComID)
+                POSCompleteMySQL.ResetAlreadySyncInPickTransactionDetail(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID)
             End If
             If POSMainSystemCompany = MainSystemForCompany.SML Then
                 POSCompleteMySQL.VoidOrderInGPTable(clsVariable.POSDBUtil, clsVariable.POSConn, _
-                                                         openSessionConnection, transID, transComID, _
+                                                         objTrans, transID, transComID, _
                                                          newDepositStatus)
             End If
 
 
             If hasEDCPayment Then
-                POSCompleteMySQL.EDC_PTT_SetSessionIDForVoidEDCPaymentInfo(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
-                                                                           transID, transComID, POSCurrentSessionID, POSComputerID, dateTimeSTwoFormat)
+                POSCompleteMySQL.EDC_PTT_SetSessionIDForVoidEDCPaymentInfo(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
+                                                                           transID, transComID, POSCurrentSessionID, POSComputerID, serverDateTimeFormat)
             End If
 
             ' After this point the function always returns True, and failures in the printing or
             ' exports below are not reported.
-            openSessionConnection.Commit()
+            objTrans.Commit()
 
         Catch ex As Exception
             POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(ex.Message, "Error During Void Process", MessageBoxIcon.Error)
-            openSessionConnection.Rollback()
+            objTrans.Rollback()
             ' Only the loyalty-point void done at 439 is reversed here. The other voids made
             ' before the transaction are not reversed in this Catch.
             If hasPTTLoyaltyCardPayment Then
@@ -982,7 +982,7 @@ Module ReprintAndVoidModule
             Case 3
                 If createdTransactionNo <> "" Then
                     Dim tmpPOSPrintJobOrder As New POSPrintJobOrder.POSPrintJobOrder(clsVariable.POSDBUtil, clsVariable.POSConn)
-                    tmpPOSPrintJobOrder.InsertRefreshKDSForDisplayData(CStr(POSComputerID), createdTransactionNo, dateTimeSTwoFormat)
+                    tmpPOSPrintJobOrder.InsertRefreshKDSForDisplayData(CStr(POSComputerID), createdTransactionNo, serverDateTimeFormat)
                 End If
         End Select
 
@@ -1092,32 +1092,32 @@ Module ReprintAndVoidModule
         End If
 
 
-        Dim dateTimeSTwo As Date 'Server Date
-        Dim dateTimeSTwoFormat As String
+        Dim serverDateTime As Date 'Server Date
+        Dim serverDateTimeFormat As String
 
-        dateTimeSTwo = POSDBSQLFront.POSUtilSQL.GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn)
-        dateTimeSTwoFormat = FormatDateTimeForMySQL(dateTimeSTwo)
+        serverDateTime = POSDBSQLFront.POSUtilSQL.GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn)
+        serverDateTimeFormat = FormatDateTimeForMySQL(serverDateTime)
 
-        Dim openSessionConnection As MySql.Data.MySqlClient.MySqlTransaction
-        openSessionConnection = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
+        Dim objTrans As MySql.Data.MySqlClient.MySqlTransaction
+        objTrans = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
         Try
-            POSCompleteMySQL.VoidCreditMoneyTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, cmTransID, cmTransComID, _
-                                                        authorizeVoidBill.AuthorizeStaffID, dateTimeSTwoFormat, authorizeVoidBill.AllReasonText)
+            POSCompleteMySQL.VoidCreditMoneyTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, cmTransID, cmTransComID, _
+                                                        authorizeVoidBill.AuthorizeStaffID, serverDateTimeFormat, authorizeVoidBill.AllReasonText)
             ' Only the first pay-by-credit row feeds the recalculation and the unpaid flag.
-            POSCompleteMySQL.ReCalculatePreviousCreditMoneyAfterVoid(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+            POSCompleteMySQL.ReCalculatePreviousCreditMoneyAfterVoid(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
             CInt(dtPayByCreditDetail.Rows(0).Item("TransactionID")), CInt(dtPayByCreditDetail.Rows(0).Item("ComputerID")), _
             CInt(dtPayByCreditDetail.Rows(0).Item("PayID")), _
-            CDec(dtPayByCreditDetail.Rows(0).Item("PreviousCreditMoney")), dateTimeSTwoFormat)
+            CDec(dtPayByCreditDetail.Rows(0).Item("PreviousCreditMoney")), serverDateTimeFormat)
 
-            POSCompleteMySQL.SetUnPaidInPayDetailForVoidCM(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+            POSCompleteMySQL.SetUnPaidInPayDetailForVoidCM(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                            CInt(dtPayByCreditDetail.Rows(0).Item("TransactionID")), CInt(dtPayByCreditDetail.Rows(0).Item("ComputerID")))
             If authorizeVoidBill.ReasonID.Length > 0 Then
-                POSDBSQLFront.POSManageTransactionHistory.InsertReasonOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, cmTransID, cmTransComID, authorizeVoidBill.AuthorizeStaffID, authorizeVoidBill.ReasonID, 22, dateTimeSTwo)
+                POSDBSQLFront.POSManageTransactionHistory.InsertReasonOrderDetail(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, cmTransID, cmTransComID, authorizeVoidBill.AuthorizeStaffID, authorizeVoidBill.ReasonID, 22, serverDateTime)
             End If
-            openSessionConnection.Commit()
+            objTrans.Commit()
         Catch ex As Exception
             POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(ex.Message, "Error During Void Credit Money Process", MessageBoxIcon.Error)
-            openSessionConnection.Rollback()
+            objTrans.Rollback()
             Return False
         End Try
         Return True
@@ -1188,46 +1188,46 @@ Module ReprintAndVoidModule
         End If
 
         Dim dtPaymentDetail As DataTable = POSCompleteMySQL.ListPaymentFromTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, depositTransID, depositTransComID)
-        Dim foundShouldProcessPayment As Boolean
+        Dim isVoidPaymentSuccess As Boolean
 
         ' Each payment with a PayTypeFunction is voided in turn before the deposit row changes,
         ' and the first failure returns False.
         For count As Integer = 0 To dtPaymentDetail.Rows.Count - 1
             If dtPaymentDetail.Rows(count).Item("PayTypeFunction") <> 0 Then
                 Dim tmpPaymentFn As New POSPaymentFunction.POSPaymentFunction
-                foundShouldProcessPayment = tmpPaymentFn.VoidTransactionPayTypeFunction(clsVariable.POSDBUtil, clsVariable.POSConn, _
+                isVoidPaymentSuccess = tmpPaymentFn.VoidTransactionPayTypeFunction(clsVariable.POSDBUtil, clsVariable.POSConn, _
                                                                                         depositTransID, depositTransComID, POSComputerID,
                                                                                         POSShopID, authorizeVoidBill.AuthorizeStaffID, _
                                                                                         CInt(dtPaymentDetail.Rows(count).Item("PayTypeFunction")), receiptNo)
 
             Else
-                ' Skipping here keeps a leftover foundShouldProcessPayment from being tested for a
+                ' Skipping here keeps a leftover isVoidPaymentSuccess from being tested for a
                 ' row that has no function.
                 Continue For
             End If
-            If Not foundShouldProcessPayment Then
+            If Not isVoidPaymentSuccess Then
                 Return False
             End If
         Next
 
-        Dim dateTimeSTwo As Date 'Server Date
-        Dim dateTimeSOne As Date 'Transaction Date
-        Dim dateTimeSTwoFormat As String
-        dateTimeSOne = POSCurrentDate
-        dateTimeSTwo = POSDBSQLFront.POSUtilSQL.GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn)
-        dateTimeSTwoFormat = FormatDateTimeForMySQL(dateTimeSTwo)
+        Dim serverDateTime As Date 'Server Date
+        Dim transactionDate As Date 'Transaction Date
+        Dim serverDateTimeFormat As String
+        transactionDate = POSCurrentDate
+        serverDateTime = POSDBSQLFront.POSUtilSQL.GetServerCurrentDateTime(clsVariable.POSDBUtil, clsVariable.POSConn)
+        serverDateTimeFormat = FormatDateTimeForMySQL(serverDateTime)
 
-        Dim openSessionConnection As MySql.Data.MySqlClient.MySqlTransaction
-        openSessionConnection = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
+        Dim objTrans As MySql.Data.MySqlClient.MySqlTransaction
+        objTrans = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
         Try
-            POSCompleteMySQL.VoidDepositTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, openSessionConnection, _
+            POSCompleteMySQL.VoidDepositTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                     depositTransID, depositTransComID, _
                                                     4, authorizeVoidBill.AuthorizeStaffID, _
-                                                    dateTimeSTwoFormat)
-            openSessionConnection.Commit()
+                                                    serverDateTimeFormat)
+            objTrans.Commit()
         Catch ex As Exception
             POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(ex.Message, "Error During Void Process", MessageBoxIcon.Error)
-            openSessionConnection.Rollback()
+            objTrans.Rollback()
             Return False
         End Try
 
@@ -1334,11 +1334,11 @@ Module ReprintAndVoidModule
                 transactionName = ""
         End Select
 
-        Dim opIsSplitTrans As Boolean
+        Dim isSplitTransaction As Boolean
         If isSplitTrans = 1 Then
-            opIsSplitTrans = True
+            isSplitTransaction = True
         Else
-            opIsSplitTrans = False
+            isSplitTransaction = False
         End If
 
 
@@ -1350,7 +1350,7 @@ Module ReprintAndVoidModule
         tmpPOSPrintJobOrder.RePrintJobOrderFromFront(transID, transComID, orderList, tableID, tableName, _
                                                      noCustomer, transactionName, isCancelOrder, voidStaffID, _
                                                      voidStaffCode, voidStaffFirstName, voidStaffLastName, saleDate, POSComputerID, 17, "", _
-                                                     opIsSplitTrans, False, errMsg)
+                                                     isSplitTransaction, False, errMsg)
 
         Return True
     End Function
@@ -1517,9 +1517,9 @@ Module ReprintAndVoidModule
         Dim priceForDisplay As Decimal
         Dim dtDepositDetail As DataTable
         Dim dtOrderDetail As DataTable
-        Dim dtOtherIncome As DataTable
+        Dim dtDisplayOrderDetail As DataTable
         Dim dtTotalDetail As DataTable
-        Dim dtDepositOtherIncome As DataTable
+        Dim dtOtherIncome As DataTable
         Dim dtPaymentDetail As DataTable
         Dim vatDisplay As String
 
@@ -1567,19 +1567,19 @@ Module ReprintAndVoidModule
                                                                 transID, comID, False)
 
         If saleMode = 4 Then
-            dtDepositOtherIncome = POSDBSQLFront.POSManageTransaction.ListDepositOtherIncomeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transID, comID)
+            dtOtherIncome = POSDBSQLFront.POSManageTransaction.ListDepositOtherIncomeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transID, comID)
         Else
-            dtDepositOtherIncome = POSDBSQLFront.POSManageTransaction.ListOtherIncomeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transID, comID, False)
+            dtOtherIncome = POSDBSQLFront.POSManageTransaction.ListOtherIncomeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transID, comID, False)
         End If
 
         If saleMode = 4 Then
-            dtOtherIncome = dtOrderDetail
+            dtDisplayOrderDetail = dtOrderDetail
         Else
-            dtOtherIncome = dtBillDetail
+            dtDisplayOrderDetail = dtBillDetail
         End If
-        For rowCount = 0 To dtOtherIncome.Rows.Count - 1
+        For rowCount = 0 To dtDisplayOrderDetail.Rows.Count - 1
             ' VATType 0 appends "(n)" and 2 appends "(ex)". Other types append nothing.
-            Select Case dtOtherIncome.Rows(rowCount).Item("VATType")
+            Select Case dtDisplayOrderDetail.Rows(rowCount).Item("VATType")
                 Case 0
                     vatDisplay = "(n)"
                 Case 1
@@ -1590,26 +1590,26 @@ Module ReprintAndVoidModule
                     vatDisplay = ""
             End Select
 
-            headerString = dtOtherIncome.Rows(rowCount).Item("ProductName") & vatDisplay
-            paidOrderLst.Add(Data_PaidOrderDetail.NewPaidOrderDetail(transID, comID, CInt(dtOtherIncome.Rows(rowCount).Item("OrderDetailID")), _
-                                                                     Data_PaidOrderDetail.LineType.GENERAL, CInt(dtOtherIncome.Rows(rowCount).Item("ProductID")), _
-                                                                     CStr(dtOtherIncome.Rows(rowCount).Item("ProductCode")), headerString, _
-                                                                     CDec(dtOtherIncome.Rows(rowCount).Item("Amount")), CDec(dtOtherIncome.Rows(rowCount).Item("PricePerUnit")), _
-                                                                     CDec(dtOtherIncome.Rows(rowCount).Item("TotalPrice")), CInt(dtOtherIncome.Rows(rowCount).Item("OrderStatusID"))))
+            headerString = dtDisplayOrderDetail.Rows(rowCount).Item("ProductName") & vatDisplay
+            paidOrderLst.Add(Data_PaidOrderDetail.NewPaidOrderDetail(transID, comID, CInt(dtDisplayOrderDetail.Rows(rowCount).Item("OrderDetailID")), _
+                                                                     Data_PaidOrderDetail.LineType.GENERAL, CInt(dtDisplayOrderDetail.Rows(rowCount).Item("ProductID")), _
+                                                                     CStr(dtDisplayOrderDetail.Rows(rowCount).Item("ProductCode")), headerString, _
+                                                                     CDec(dtDisplayOrderDetail.Rows(rowCount).Item("Amount")), CDec(dtDisplayOrderDetail.Rows(rowCount).Item("PricePerUnit")), _
+                                                                     CDec(dtDisplayOrderDetail.Rows(rowCount).Item("TotalPrice")), CInt(dtDisplayOrderDetail.Rows(rowCount).Item("OrderStatusID"))))
 
-            Select Case dtOtherIncome.Rows(rowCount).Item("OrderStatusID")
+            Select Case dtDisplayOrderDetail.Rows(rowCount).Item("OrderStatusID")
                 Case 3, 4
-                    Select Case dtOtherIncome.Rows(rowCount).Item("TransactionStatusID")
+                    Select Case dtDisplayOrderDetail.Rows(rowCount).Item("TransactionStatusID")
                         Case 5, 8, 12, 13
                             ' Lines with order status 3 or 4 count only when the transaction
                             ' status is one the void paths in this module write (5, 8, 12, 13).
                             ' Lines with order status 1 or 5 always count.
-                            priceNon_VAT = priceNon_VAT + dtOtherIncome.Rows(rowCount).Item("TotalPrice")
-                            priceVAT = priceVAT + dtOtherIncome.Rows(rowCount).Item("SalePrice")
+                            priceNon_VAT = priceNon_VAT + dtDisplayOrderDetail.Rows(rowCount).Item("TotalPrice")
+                            priceVAT = priceVAT + dtDisplayOrderDetail.Rows(rowCount).Item("SalePrice")
                     End Select
                 Case 1, 5
-                    priceNon_VAT = priceNon_VAT + dtOtherIncome.Rows(rowCount).Item("TotalPrice")
-                    priceVAT = priceVAT + dtOtherIncome.Rows(rowCount).Item("SalePrice")
+                    priceNon_VAT = priceNon_VAT + dtDisplayOrderDetail.Rows(rowCount).Item("TotalPrice")
+                    priceVAT = priceVAT + dtDisplayOrderDetail.Rows(rowCount).Item("SalePrice")
             End Select
         Next
         ' LINE rows with OrderDetailID -1 separate the sections.
@@ -1664,35 +1664,35 @@ Module ReprintAndVoidModule
 
         otherIncome = 0
         vatOtherIncome = 0
-        For rowCount = 0 To dtDepositOtherIncome.Rows.Count - 1
-            Select Case dtDepositOtherIncome.Rows(rowCount).Item("IncomeStatus")
+        For rowCount = 0 To dtOtherIncome.Rows.Count - 1
+            Select Case dtOtherIncome.Rows(rowCount).Item("IncomeStatus")
                 ' Other income with status 3 or 4 is neither shown nor summed.
                 Case 3, 4
                     Continue For
             End Select
-            headerString = CStr(dtDepositOtherIncome.Rows(rowCount).Item("DisplayName"))
+            headerString = CStr(dtOtherIncome.Rows(rowCount).Item("DisplayName"))
             If POSShopProperty("PrintVATInReceipt") = 1 Then
                 If POSShopProperty("DisplayReceiptVATableType") = 2 Then
-                    lineOtherIncome = dtDepositOtherIncome.Rows(rowCount).Item("Income")
+                    lineOtherIncome = dtOtherIncome.Rows(rowCount).Item("Income")
                 Else
-                    lineOtherIncome = dtDepositOtherIncome.Rows(rowCount).Item("Income") + dtDepositOtherIncome.Rows(rowCount).Item("IncomeVAT")
+                    lineOtherIncome = dtOtherIncome.Rows(rowCount).Item("Income") + dtOtherIncome.Rows(rowCount).Item("IncomeVAT")
                 End If
             Else
-                lineOtherIncome = dtDepositOtherIncome.Rows(rowCount).Item("Income") + dtDepositOtherIncome.Rows(rowCount).Item("IncomeVAT")
+                lineOtherIncome = dtOtherIncome.Rows(rowCount).Item("Income") + dtOtherIncome.Rows(rowCount).Item("IncomeVAT")
             End If
             ' Default income lines show 0 in the amount column, and a non-numeric IncomeAmount
             ' also shows 0.
-            If dtDepositOtherIncome.Rows(rowCount).Item("IsDefaultIncome") = 1 Then
+            If dtOtherIncome.Rows(rowCount).Item("IsDefaultIncome") = 1 Then
                 purePrice = 0
             Else
                 Try
-                    purePrice = CDec(dtDepositOtherIncome.Rows(rowCount).Item("IncomeAmount"))
+                    purePrice = CDec(dtOtherIncome.Rows(rowCount).Item("IncomeAmount"))
                 Catch ex As Exception
                     purePrice = 0
                 End Try
             End If
-            otherIncome = otherIncome + dtDepositOtherIncome.Rows(rowCount).Item("Income")
-            vatOtherIncome = vatOtherIncome + dtDepositOtherIncome.Rows(rowCount).Item("IncomeVAT")
+            otherIncome = otherIncome + dtOtherIncome.Rows(rowCount).Item("Income")
+            vatOtherIncome = vatOtherIncome + dtOtherIncome.Rows(rowCount).Item("IncomeVAT")
             paidOrderLst.Add(Data_PaidOrderDetail.NewPaidOrderDetail(transID, comID, -1, Data_PaidOrderDetail.LineType.OTHERINCOME, 0, "", headerString, purePrice, 0, lineOtherIncome, 0))
         Next
         If dtTotalDetail.Rows.Count > 0 Then
