@@ -24,7 +24,7 @@ Module ReprintAndVoidModule
         ' as void receipts (history type 36). Status 16 maps to 37, and every other status maps to
         ' 5.
         Select Case transStatusID
-        Case 5, 8, 12, 13   'Void
+        Case ReceiptType.ReceivedChangeVoid, ReceiptType.PaidReceiptVoid, ReceiptType.VoidGiveCash, ReceiptType.VoidTaxInvoiceBill   'Void
             reprintType = 36
         Case 16  'Close CM
             reprintType = 37
@@ -35,7 +35,7 @@ Module ReprintAndVoidModule
         End Select
 
         ' For SML, a normal reprint of a bill that has no print-receipt history row is logged as
-        ' type 4. It then prints every receipt of the transaction at 64 instead of one.
+        ' type 4. It then prints every receipt of the transaction instead of one.
         If POSMainSystemCompany = MainSystemForCompany.SML And reprintType = 5 Then
             If POSDBSQLFront.POSManageTransactionHistory.IsTransactionPrintReceiptInHistoryTable(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID) Then
             Else
@@ -66,7 +66,7 @@ Module ReprintAndVoidModule
             Dim tmpPOSPrintReceipt As New POSPrintReceiptModule.POSReceipt(clsVariable.POSDBUtil, clsVariable.POSConn)
 
             Select Case transStatusID
-                Case 5, 8, 12, 13
+                Case ReceiptType.ReceivedChangeVoid, ReceiptType.PaidReceiptVoid, ReceiptType.VoidGiveCash, ReceiptType.VoidTaxInvoiceBill
                     tmpPOSPrintReceipt.PrintVoidTransactionReceipt(transID, transComID, receiptNo, _
                     saleMode, POSPrintProductNameLangIDInReceipt)
                 Case Else
@@ -111,7 +111,7 @@ Module ReprintAndVoidModule
 
         ' An already-voided status ends with a message and returns True.
         Select Case POSCompleteMySQL.GetCurrentTransactionStatus(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID)
-            Case 5, 8, 12, 13 'Already Void
+            Case ReceiptType.ReceivedChangeVoid, ReceiptType.PaidReceiptVoid, ReceiptType.VoidGiveCash, ReceiptType.VoidTaxInvoiceBill 'Already Void
                 POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(POSLanguageFunction.GetLanguageText(22, 3, "ใบเสร็จที่เลือกได้ทำการยกเลิกเรียบร้อยแล้ว"), POSLanguageFunction.GetLanguageText(22, 1, "ไม่อนุญาตให้แก้ใขบิล"), MessageBoxIcon.Exclamation)
                 Return True
             Case 6, 7, 9, 11
@@ -124,8 +124,7 @@ Module ReprintAndVoidModule
         ' automatically, any open detail row blocks the void until the table is closed.
         If POSBuffet_AddOrderAfterPaidTransaction <> 0 And _
             POSMainProperty("AutoCloseTransactionAfterPaid") = 0 Then
-            Dim dtTable As DataTable = POSDBSQLFront.POSManageTransaction.GetTransactionDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, True)
-            If dtTable.Rows.Count <> 0 Then
+            If POSDBSQLFront.POSManageTransaction.GetTransactionDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, True).Rows.Count <> 0 Then
                 POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(POSLanguageFunction.GetLanguageText(22, 20, "กรุณาปิดโต๊ะหมายเลขนี้ก่อนจะทำการยกเลิกใบเสร็จนี้"), POSLanguageFunction.GetLanguageText(22, 1, "ไม่อนุญาตให้แก้ใขบิล"), MessageBoxIcon.Exclamation)
                 Return False
             End If
@@ -145,7 +144,7 @@ Module ReprintAndVoidModule
         Dim foundProductHasPrepaidCardMember As Boolean = False
         Dim voidOrderDetailIDList() As Integer = New Integer() {}
         ' foundProductSet and foundProductHasPrepaidCardMember decide, inside the transaction,
-        ' whether package history is reset at 646 and whether VoidProductPackage runs at 660.
+        ' whether package history is reset and whether VoidProductPackage runs.
         For rowCount As Integer = 0 To dtOrderDetail.Rows.Count - 1
             ReDim Preserve voidOrderDetailIDList(voidOrderDetailIDList.Length)
             voidOrderDetailIDList(voidOrderDetailIDList.Length - 1) = CInt(dtOrderDetail.Rows(rowCount).Item("OrderDetailID"))
@@ -167,7 +166,7 @@ Module ReprintAndVoidModule
         End If
 
         ' This is asked early so the answer also decides whether
-        ' VoidAllPayByCreditMoneyFromTransaction runs at 669.
+        ' VoidAllPayByCreditMoneyFromTransaction runs.
         Dim hasPayByCreditMoney As Boolean = POSCompleteMySQL.CheckTransactionHasPayByCreditMoney(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID)
         If hasPayByCreditMoney Then
             Dim confirmDialog As DialogResult = POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.ConfirmDialog(POSLanguageFunction.GetLanguageText(22, 4, "บิลใบนี้มีการจ่ายเงินจากเงินเชื่อที่ค้างอยู่แล้ว การแก้ไขบิลนี้จะไปยกเลิกการจ่ายเงินเชื่อดังกล่าวด้วย") & vbLf & POSLanguageFunction.GetLanguageText(22, 5, "คุณต้องการยกเลิกบิลใบนี้ใช่หรือไม่"), POSLanguageFunction.GetLanguageText(22, 6, "ยกเลิกบิล"))
@@ -178,7 +177,7 @@ Module ReprintAndVoidModule
 
         Dim errMsg As String = ""
         ' Ponta bills skip this check. Their redeem payments go through Ponta_VoidPaymentByRedeem
-        ' at 517.
+        ' below.
         If POSThirdPartyRewardSystem <> RewardPoint3rdParty.Ponta AndAlso POSHasRewardPoint And _
             (dtTransDetail.Rows(0).Item("MemberDiscountID") <> 0 Or POSHasOfflineMemberForReward) Then
             If Not POSRedeemPoint.POSRewardAndRedeemPoint.CheckCanVoidTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, errMsg) Then
@@ -188,14 +187,14 @@ Module ReprintAndVoidModule
         Dim prepaidErrMsg As String = ""
         Dim isTopup As Boolean
         If POSHasPrepaidCardFeature Then
-            ' isTopup is returned by this check and decides at 760 whether Prepaid_VoidTransaction
+            ' isTopup is returned by this check and decides whether Prepaid_VoidTransaction
             ' runs.
             If Not POSRedeemPoint.POSRewardAndRedeemPoint.Prepaid_CheckCanVoidTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, prepaidErrMsg, isTopup) Then
                 Return False
             End If
         End If
         Dim dtValueDesignCashCard As DataTable
-        ' An empty table when the feature is off makes the ValueDesign void at 447 skip.
+        ' An empty table when the feature is off makes the ValueDesign void below skip.
         If POSLink2OtherSystem.HasValueDesignCashCardFeature Then
             dtValueDesignCashCard = POSLink2OtherSystem.ValueDesign_GetTopupOrPaymentLogForVoid(transID, transComID)
         Else
@@ -232,7 +231,7 @@ Module ReprintAndVoidModule
         If POSShopProperty("IsStockAtRealTime") > 0 Then
             ' With real-time stock, option 0 asks the user, while options 1 and 2 act as No. Any
             ' other option keeps the answer from the first confirmation. Without real-time stock
-            ' the answer is Yes. No leads to the not-produced path at 598; Yes leads to the
+            ' the answer is Yes. No leads to the not-produced path; Yes leads to the
             ' already-produced path.
             Select Case POSShopProperty("VoidBillProduceProductOption")
                 Case 0
@@ -246,11 +245,11 @@ Module ReprintAndVoidModule
         End If
 
         'Set Deposit Type If the Void transaction is sale mode not equal to deposite and the bill is not belong to deposit trnasaction
-        If (dtTransDetail.Rows(0).Item("SaleMode") <> 4 And dtTransDetail.Rows(0).Item("FromDepositTransactionID") <> 0) Then
+        If dtTransDetail.Rows(0).Item("SaleMode") <> 4 And dtTransDetail.Rows(0).Item("FromDepositTransactionID") <> 0 Then
             ' Only a bill that is not sale mode 4 but was made from a deposit reaches this
             ' question. Yes voids that deposit (value 4), No resets its status (value 1), and -1
             ' below means no deposit link. The value is passed as the status to the deposit calls
-            ' at 684 and 690.
+            ' below.
             If POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.ConfirmDialog(POSLanguageFunction.GetLanguageText(22, 10, "รายการที่ต้องการยกเลิก เป็นรายการที่มาจากการมัดจำ ต้องการให้ยกเลิกการมัดจำนี้ด้วยเลยหรือไม่ ซึ่งถ้ายกเลิกการมัดจำด้วยจะไม่สามารถนำการมัดจำนี้มาทำรายการใหม่"), POSLanguageFunction.GetLanguageText(22, 6, "ยกเลิกบิล")) = Windows.Forms.DialogResult.Yes Then
                 fromDepositNewStatus = 4
             Else
@@ -286,7 +285,7 @@ Module ReprintAndVoidModule
 
         For count As Integer = 0 To dtPaymentDetail.Rows.Count - 1
             ' Each distinct PayTypeFunction is collected once, so several payments sharing a
-            ' function are voided by a single call at 318.
+            ' function are voided by a single call.
             If dtPaymentDetail.Rows(count).Item("PayTypeFunction") <> 0 Then
                 WriteDataToLogFile("Prepare Data For Void Payment Type For PayTypeID = " & dtPaymentDetail.Rows(count).Item("PayTypeID") & ", PayTypeFunction = " & dtPaymentDetail.Rows(count).Item("PayTypeFunction"), "")
                 ' typeFunctionFound is reset on every pass. The list is empty only for the first
@@ -331,10 +330,10 @@ Module ReprintAndVoidModule
                 End If
 
                 If POSCompleteMySQL.IsPaymentVoidFromEDC(clsVariable.POSDBUtil, clsVariable.POSConn, voidFromEDCPayTypeID) = 1 Then
-                    ' The last matching row wins, and only that one payment row is voided at 422.
+                    ' The last matching row wins, and only that one payment row is voided.
                     edcPaymentRowIndex = count
                     ' Only IsFromEDC 11, 13 and 14 (and PayTypeID 1101 or 1102 above) set
-                    ' hasEDCPayment and route to the co-brand void at 430. Other matches use the
+                    ' hasEDCPayment and route to the co-brand void. Other matches use the
                     ' SynEDC void.
                     Select Case dtPaymentDetail.Rows(count).Item("IsFromEDC")
                         Case 11, 13, 14
@@ -344,7 +343,7 @@ Module ReprintAndVoidModule
                     End Select
                 End If
 
-                ' Each of these IsFromEDC values is kept for the loop at 458, which makes one
+                ' Each of these IsFromEDC values is kept for the loop below, which makes one
                 ' VoidPaymentFromOtherEDCType call per payment row.
                 Select Case dtPaymentDetail.Rows(count).Item("IsFromEDC")
                     Case 110, 50, 15 'Taew Payment
@@ -357,7 +356,7 @@ Module ReprintAndVoidModule
             If POSPTTProperty.HasLoyaltyFeature AndAlso dtPaymentDetail.Rows(count).Item("SmartCardID") = 13 And _
                 dtPaymentDetail.Rows(count).Item("CreditCardType") = 2 Then 'Loyalty Card
                 ' A null PaidByName is written back as "" so the Trim below can run. Only
-                ' non-blank numbers are sent to PTTLoyalty_VoidQRManual at 416.
+                ' non-blank numbers are sent to PTTLoyalty_VoidQRManual.
                 If IsDBNull(dtPaymentDetail.Rows(count).Item("PaidByName")) Then
                     dtPaymentDetail.Rows(count).Item("PaidByName") = ""
                 End If
@@ -442,7 +441,7 @@ Module ReprintAndVoidModule
         Dim newTransactionStatus As Integer
         Dim isPrepareDataSuccess As Boolean
         ' Temporary sale-document data is prepared before the transaction, and only for
-        ' TotalOneReceiptID. It is dropped at 833 after the commit.
+        ' TotalOneReceiptID. It is dropped after the commit.
         If confirmDialogResult = Windows.Forms.DialogResult.No Then
             Select Case POSShopProperty("IsStockAtRealTime")
                 Case 1
@@ -484,7 +483,7 @@ Module ReprintAndVoidModule
         End If
 
 
-        ' Loyalty QR numbers collected at 301 are voided here. A failure returns False before the
+        ' Loyalty QR numbers collected above are voided here. A failure returns False before the
         ' database transaction.
         If thirdPartyTruePointNoList.Length > 0 Then
             Dim voidQRManualResult As Boolean = POSPTTProperty.PTTLoyalty_VoidQRManual(hMainWnd, transID, transComID, thirdPartyTruePointNoList)
@@ -493,7 +492,7 @@ Module ReprintAndVoidModule
             End If
         End If
 
-        ' These card, EDC and loyalty reversals run before the transaction at 596 opens, so a
+        ' These card, EDC and loyalty reversals run before the transaction below opens, so a
         ' rollback there does not undo them. The Catch below reverses only the loyalty-point void.
         ' edcPaymentRowIndex is the last payment row that matched an EDC void type. hasEDCPayment
         ' picks the co-brand void over the SynEDC void.
@@ -550,7 +549,7 @@ Module ReprintAndVoidModule
 
         Try
             Select Case dtTransDetail.Rows(0).Item("TransactionAdditionalType")
-                Case 1
+                Case ReceiptAdditionalType.SpecialReceiptType_PaidMemberInvoice
                     Dim tmpErrMsg As String = ""
                     If Not POSCAsianFeature.POSCACFeature.VoidCounterServiceInvoiceDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, tmpErrMsg) Then
                         tmpErrMsg = "Void counter service invoice detail : " & vbLf & tmpErrMsg
@@ -558,7 +557,7 @@ Module ReprintAndVoidModule
                         POSDBSQLFront.POSUtilSQL.InsertErrorDetail(clsVariable.POSDBUtil, clsVariable.POSConn, tmpErrMsg)
                         Return False
                     End If
-                Case 2
+                Case ReceiptAdditionalType.SpecialReceiptType_PaidMemberPrivilege
                     Dim tmpErrMsg As String = ""
                     If Not POSCAsianFeature.POSCACFeature.VoidMemberUsePrivilegeDetail(clsVariable.POSDBUtil, clsVariable.POSConn, transID, transComID, tmpErrMsg) Then
                         tmpErrMsg = "Void use privilege detail : " & vbLf & tmpErrMsg
@@ -630,12 +629,12 @@ Module ReprintAndVoidModule
                 End If
         End Select
 
-        ' The AOT RC code is requested here and confirmed only after the commit at 842. A void
+        ' The AOT RC code is requested here and confirmed only after the commit. A void
         ' that fails between the two never confirms it.
         Select Case POSExportToOtherSystem.ExportForSystemType
             Case ExportDataToOtherSystemType.AOT
                 'Void Reserve RC Code From AOT
-                Dim isPrintTaxInvoice As Object
+                Dim isPrintTaxInvoice As Boolean
                 If voidReceiptType = PaymentBy.ItemID Then
                     isPrintTaxInvoice = True
                 Else
@@ -644,7 +643,7 @@ Module ReprintAndVoidModule
                 Dim tmpRCCode As String = ""
                 Dim tmpErrMsg As String = ""
                 ' isPrintTaxInvoice is True only for ItemID voids.
-                If Not POSExportToOtherSystem.AOT_RequestRCCode(transID, transComID, False, PaymentBy.Voucher, CBool(isPrintTaxInvoice), authorizeVoidBill.AuthorizeStaffID, authorizeVoidBill.AllReasonText, tmpRCCode, tmpErrMsg) Then
+                If Not POSExportToOtherSystem.AOT_RequestRCCode(transID, transComID, False, PaymentBy.Voucher, isPrintTaxInvoice, authorizeVoidBill.AuthorizeStaffID, authorizeVoidBill.AllReasonText, tmpRCCode, tmpErrMsg) Then
                     tmpErrMsg = POSLanguageFunction.GetLanguageText(71, 4, "ไม่อนุญาตให้ทำการจ่ายเงินใบเสร็จได้เนื่องจากไม่สามารถขอค่า RCCode จากทาง AOT ได้") & " : " & tmpErrMsg
                     POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(tmpErrMsg, POSLanguageFunction.GetLanguageText(22, 1, "ไม่อนุญาตให้แก้ใขบิล"), MessageBoxIcon.Exclamation)
                     tmpErrMsg = "Error When Get AOT RC Code : " & tmpErrMsg
@@ -679,12 +678,12 @@ Module ReprintAndVoidModule
         Dim objTrans As MySql.Data.MySqlClient.MySqlTransaction
         ' Every database write from here to Commit is in this one Serializable transaction, so any
         ' exception rolls all of them back together. The only early exit inside it is the prepaid
-        ' failure at 766, which rolls back before it returns.
+        ' failure, which rolls back before it returns.
         objTrans = clsVariable.POSConn.BeginTransaction(IsolationLevel.Serializable)
         Try
             ' The No path writes the void stock document, sets status 8 or 13 and uses deposit
             ' status 4. The Yes path sets status 5 or 12 and uses deposit status 3.
-            ' newDepositStatus is read only by VoidOrderInGPTable at 802.
+            ' newDepositStatus is read only by VoidOrderInGPTable.
             If confirmDialogResult = Windows.Forms.DialogResult.No Then
                 Select Case moveDataTransactionToTempData
                     Case CreateSaleStockType.CreateSaleDocumentForOneTransaction
@@ -692,13 +691,13 @@ Module ReprintAndVoidModule
                             Case PaymentBy.TotalOneReceiptID
                                 TransferTransAndGenSaleDoc.POSTransferTransactionAndGenerateSaleDocument.CreateSaleStockMaterialForDocument(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, CInt(POSMainProperty("HeadOrBranch")), _
                                                                                                                                           "OrderTransaction", POSDocType.VoidBill, authorizeVoidBill.AuthorizeStaffID, POSComputerID, True, serverDateTimeFormat)
-                                newTransactionStatus = 8
+                                newTransactionStatus = ReceiptType.PaidReceiptVoid
                             Case PaymentBy.ItemID   'Void other receipt record
                                 Dim dtOtherReceiptDetail As DataTable = POSTransferTransactionAndGenerateSaleDocument.GetOtherReceiptTransactionDetail(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID)
                                 Dim printPaymentID As Integer = POSTransferTransactionAndGenerateSaleDocument.GetVoidDocumentTypeFromPaymentType(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID)
                                 POSTransferTransactionAndGenerateSaleDocument.CreateAmountAndPriceMaterialDocDetailFromVoid(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, CInt(POSMainProperty("HeadOrBranch")), _
                                                                                                                             transID, transComID, transShopID, CInt(dtTransDetail.Rows(0).Item("StockInvID")), "OrderTransaction", "OrderDetail", CInt(dtTransDetail.Rows(0).Item("DocType")), printPaymentID, transactionDate, authorizeVoidBill.AuthorizeStaffID, POSComputerID, "", "", serverDateTimeFormat)
-                                newTransactionStatus = 13
+                                newTransactionStatus = ReceiptType.VoidTaxInvoiceBill
                         End Select
                     Case CreateSaleStockType.CreateSaleDocumentForOneTransactionForSaleDocument   'void product when pay sale document go to sale table but don't update stock amount Add Later
                         Select Case voidReceiptType
@@ -706,20 +705,20 @@ Module ReprintAndVoidModule
                                 POSTransferTransactionAndGenerateSaleDocument.CreateVoidStockDocumentNormalReceiptForSaleDocument(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                                                                                                   CInt(POSMainProperty("HeadOrBranch")), transID, transComID, _
                                                                                                                                   "OrderTransaction", authorizeVoidBill.AuthorizeStaffID, POSComputerID, serverDateTimeFormat)
-                                newTransactionStatus = 8
+                                newTransactionStatus = ReceiptType.PaidReceiptVoid
                             Case PaymentBy.ItemID   'Void other receipt record
                                 POSTransferTransactionAndGenerateSaleDocument.CreateVoidAmountAndPriceForStockDocumentOtherReceiptForSaleDocument(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                                                                                                                    CInt(POSMainProperty("HeadOrBranch")), transID, transComID, _
                                                                                                                                                    transactionDate, authorizeVoidBill.AuthorizeStaffID, POSComputerID, _
                                                                                                                                                    serverDateTimeFormat)
-                                newTransactionStatus = 13
+                                newTransactionStatus = ReceiptType.VoidTaxInvoiceBill
                         End Select
                     Case Else   'void product only and not send it to sale stock
                         Select Case voidReceiptType
                             Case PaymentBy.TotalOneReceiptID
-                                newTransactionStatus = 8
+                                newTransactionStatus = ReceiptType.PaidReceiptVoid
                             Case PaymentBy.ItemID   'Void other receipt record
-                                newTransactionStatus = 13
+                                newTransactionStatus = ReceiptType.VoidTaxInvoiceBill
                         End Select
                 End Select
                 POSCompleteMySQL.VoidWholeNotProduceTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, _
@@ -728,9 +727,9 @@ Module ReprintAndVoidModule
             Else 'Finished Cooking Order Need Some Authorize To Void It
                 Select Case voidReceiptType
                     Case PaymentBy.TotalOneReceiptID
-                        newTransactionStatus = 5
+                        newTransactionStatus = ReceiptType.ReceivedChangeVoid
                     Case PaymentBy.ItemID   'Void other receipt record
-                        newTransactionStatus = 12
+                        newTransactionStatus = ReceiptType.VoidGiveCash
                 End Select
                 POSCompleteMySQL.VoidWholeAlreadyProduceTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, _
                 objTrans, transID, transComID, newTransactionStatus, authorizeVoidBill.AuthorizeStaffID, serverDateTimeFormat, authorizeVoidBill.AllReasonText)
@@ -797,7 +796,7 @@ Module ReprintAndVoidModule
             'Must Set It Because This Transaction Is Deposit Transaction
             If dtTransDetail.Rows(0).Item("SaleMode") = 4 Then
                 ' A sale mode 4 bill's own deposit row is set to 4. This is the value
-                ' VoidDepositTransaction writes at 1078 and treats as already voided at 1017.
+                ' VoidDepositTransaction writes and treats as already voided.
                 POSCompleteMySQL.VoidDepositTransaction(clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, _
                                                         CInt(dtTransDetail.Rows(0).Item("TransactionID")), _
                                                         CInt(dtTransDetail.Rows(0).Item("ComputerID")), _
@@ -809,15 +808,14 @@ Module ReprintAndVoidModule
             If dtTransDetail.Rows(0).Item("IsFromOtherTransaction") = 1 Then
                 'Update the history to void the other normal transacton
 
-                Dim oldOldStatusID As Integer = 5
                 ' A bill made from another transaction has its void history updated with status 5.
                 POSDBSQLFront.POSManageTransactionHistory.UpdateTransactionStatusFromVoidHistory( _
-                                                        clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID, oldOldStatusID)
+                                                        clsVariable.POSDBUtil, clsVariable.POSConn, objTrans, transID, transComID, ReceiptType.ReceivedChangeVoid)
             End If
 
             ' With checker system 2 or 3, option 2 marks process rows 98 and any other option
             ' marks them 99. The KDS call returns createdTransactionNo, which triggers the display
-            ' refresh at 862 after the commit.
+            ' refresh after the commit.
             Dim checkerNewStatus As Integer
             Select Case POSShopProperty("HasCheckerSystem")
                 Case 2
@@ -930,7 +928,7 @@ Module ReprintAndVoidModule
         Catch ex As Exception
             POSAuthorizeAndMessageModule.POSFrontAuthorizeAndMessage.MessageDialog(ex.Message, "Error During Void Process", MessageBoxIcon.Error)
             objTrans.Rollback()
-            ' Only the loyalty-point void done at 439 is reversed here. The other voids made
+            ' Only the loyalty-point void done above is reversed here. The other voids made
             ' before the transaction are not reversed in this Catch.
             If hasPTTLoyaltyCardPayment Then
                 Dim tmpErrMsg As String = ""
@@ -943,7 +941,7 @@ Module ReprintAndVoidModule
             Return False
         End Try
 
-        ' The temporary table exists only where 383 or 393 prepared it.
+        ' The temporary table exists only where the stock cases above prepared it.
         Select Case moveDataTransactionToTempData
             Case CreateSaleStockType.CreateSaleDocumentForOneTransaction, CreateSaleStockType.CreateSaleDocumentForOneTransactionForSaleDocument
                 Select Case voidReceiptType
@@ -990,7 +988,7 @@ Module ReprintAndVoidModule
             POSRedeemPoint.POSRewardAndRedeemPoint.ProcessAfterVoidTrasaction(clsVariable.POSDBUtil, clsVariable.POSConn)
         End If
 
-        ' resultPromotionPackageData is filled at 772 inside the transaction and sent only after
+        ' resultPromotionPackageData is filled inside the transaction and sent only after
         ' the commit.
         If POSMemberPromotionPackageFeature = MemberPromotionPackageType.MPP And resultPromotionPackageData.Length <> 0 Then
             Dim tmpErrMsg As String = ""
@@ -1598,16 +1596,16 @@ Module ReprintAndVoidModule
                                                                      CDec(dtDisplayOrderDetail.Rows(rowCount).Item("TotalPrice")), CInt(dtDisplayOrderDetail.Rows(rowCount).Item("OrderStatusID"))))
 
             Select Case dtDisplayOrderDetail.Rows(rowCount).Item("OrderStatusID")
-                Case 3, 4
+                Case OrderStatus.Void, OrderStatus.Refund
                     Select Case dtDisplayOrderDetail.Rows(rowCount).Item("TransactionStatusID")
-                        Case 5, 8, 12, 13
+                        Case ReceiptType.ReceivedChangeVoid, ReceiptType.PaidReceiptVoid, ReceiptType.VoidGiveCash, ReceiptType.VoidTaxInvoiceBill
                             ' Lines with order status 3 or 4 count only when the transaction
                             ' status is one the void paths in this module write (5, 8, 12, 13).
                             ' Lines with order status 1 or 5 always count.
                             priceNon_VAT = priceNon_VAT + dtDisplayOrderDetail.Rows(rowCount).Item("TotalPrice")
                             priceVAT = priceVAT + dtDisplayOrderDetail.Rows(rowCount).Item("SalePrice")
                     End Select
-                Case 1, 5
+                Case OrderStatus.Pending, OrderStatus.Served
                     priceNon_VAT = priceNon_VAT + dtDisplayOrderDetail.Rows(rowCount).Item("TotalPrice")
                     priceVAT = priceVAT + dtDisplayOrderDetail.Rows(rowCount).Item("SalePrice")
             End Select
@@ -1647,7 +1645,7 @@ Module ReprintAndVoidModule
             If dtTotalDetail.Rows(0).Item("ServiceCharge") > 0 Then
                 headerString = POSLanguageFunction.GetLanguageText(23, 39, "Service charge") & " " & Format(dtTotalDetail.Rows(0).Item("ServiceChargePercent"), StringFormat_Percent) & "%"
                 ' With PrintVATInReceipt 1 and DisplayReceiptVATableType 2, the service charge is
-                ' shown without its VAT, which goes into the VAT line at 1509 or 1523. Otherwise
+                ' shown without its VAT, which goes into the VAT line below. Otherwise
                 ' the VAT is included in the service charge line.
                 If POSShopProperty("PrintVATInReceipt") = 1 Then
                     If POSShopProperty("DisplayReceiptVATableType") = 2 Then
